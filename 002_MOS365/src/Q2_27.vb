@@ -1,0 +1,8 @@
+''' <summary>
+''' Only a logger is declared here; all behaviour comes from Q2Base.
+''' </summary>
+Public Class Q2_27
+  Inherits Q2Base
+  Private logger As log4net.ILog = log4net.LogManager.GetLogger("LQ227")
+
+End Class
