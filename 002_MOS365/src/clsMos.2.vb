@@ -3,12 +3,11 @@ Imports System.IO
 ''' <summary>
 ''' Fixed settings for the Word edition of the practice software, read through these shared members.
 ''' </summary>
-Public Class clsMos
+Partial Public Class clsMos
     Inherits clsMosBase
 
     Public Shared ReadOnly VersionCode As String = "01.001"
     Public Shared ReadOnly ModelNumber As String = "FPT1913"
-    Public Shared ReadOnly AppConstName As String = "MOS Word 365"
     Public Shared ReadOnly BookConstName As String = "MOS Word 365 対策テキスト＆問題集"
     Public Shared ReadOnly VelrovikUrl As String = "https://www.publisher.example/goods/downloads/officespecialist/fpt2302/j7w65/movie/index.html"
     Public Shared ReadOnly UpdatePage As String = "https://www.publisher.example/goods/downloads/officespecialist/fpt2302/update.html"

@@ -12,7 +12,7 @@ Partial Public Class clsMos
     ''' <summary>
     ''' アプリ名
     ''' </summary>
-    Public Const AppConstName As String = "WD365 Series"
+    Public Const AppConstName As String = "MOS Word 365"
 
     ''' <summary>
     ''' デフォルトタイトル
