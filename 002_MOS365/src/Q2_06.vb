@@ -78,7 +78,7 @@ Public Class Q2_06
     Public Overrides Sub AfterClose()
         MyBase.AfterClose()
         ' Both the desktop copy and the backup are removed only when ReviewMode is No or Project.
-        If velrovikExam.ReviewMode = velrovikExam.ReviewModes.No OrElse velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
+        If velrovikExam.ReviewMode = velrovikExam.ReviewModes.None OrElse velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
             Dim strFolderPath As String = System.IO.Path.Combine(System.Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
             Dim strHistoryFolder As String = System.IO.Path.Combine(GetHistoyFolderPath, "backup")
             Dim strFilePath As String = System.IO.Path.Combine(strFolderPath, "利用予定表.pdf")

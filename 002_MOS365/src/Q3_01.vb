@@ -62,7 +62,7 @@ Public Class Q3_01
         MyBase.AfterClose()
         ' Outside review mode, or in project review mode, the stored value is reset to True on
         ' close while the exam is running.
-        If velrovikExam.ReviewMode = velrovikExam.ReviewModes.No OrElse velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
+        If velrovikExam.ReviewMode = velrovikExam.ReviewModes.None OrElse velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
             Dim showall As Boolean = True
             If velrovikExam.ExamEnd = False Then
                 If Not System.IO.Directory.Exists(strHistoryFolderPath) Then

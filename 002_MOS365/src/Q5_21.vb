@@ -49,7 +49,7 @@ Public Class Q5_21
     ''' </summary>
     Public Overrides Sub AfterClose()
         MyBase.AfterClose()
-        If velrovikExam.ReviewMode = velrovikExam.ReviewModes.no OrElse velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
+        If velrovikExam.ReviewMode = velrovikExam.ReviewModes.None OrElse velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
             Dim myDocumentFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.DesktopDirectory)
             Dim folderPath As String = Path.Combine(myDocumentFolder, _StudyDocumentsFolderName, _StudyFolderName)
 

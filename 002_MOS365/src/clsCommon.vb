@@ -31,6 +31,18 @@ Partial Public Class clsCommon
         Public x As Single
         Public y As Single
     End Structure
+
+    ''' <summary>
+    ''' メッセージの改行(dlgMessageはCRLFだけを改行にする)
+    ''' </summary>
+    Public Const StrNewLine As String = vbCrLf
+
+    ''' <summary>
+    ''' 削除対象の種類(DeleteFileのfirstSleepに渡るので、Fileは待ち時間なし)
+    ''' </summary>
+    Public Enum FileKind
+        File = 0
+    End Enum
 #End Region
 
 #Region "マクロ構文"
@@ -777,6 +789,18 @@ Partial Public Class clsCommon
 #End Region
 
 #Region "ログローテーション"
+    ''' <summary>
+    ''' log4netのファイルアペンダーが書いているログファイルのパス(無い場合は空文字)
+    ''' </summary>
+    Public Shared Function getLogFilePath() As String
+        For Each logAppender In LogManager.GetRepository(GetType(clsCommon).Assembly).GetAppenders()
+            If TypeOf logAppender Is Appender.FileAppender Then
+                Return CType(logAppender, Appender.FileAppender).File
+            End If
+        Next
+        Return ""
+    End Function
+
     Public Shared Sub LogRotate()
         Dim Log As ILog = LogManager.GetLogger("LC01")
         Dim targetLogPath As String = getLogFilePath()

@@ -9,6 +9,9 @@ Imports Microsoft.Win32
 ''' <summary>OfficeQuestの基底クラス</summary>
 Public MustInherit Class clsOfficeQuest
 
+    ''' <summary>ベル文字(比較前に取り除く制御文字)</summary>
+    Private Const vbBel As Char = ChrW(7)
+
     ''' <summary>試験画面</summary>
     Protected _Form As velrovikExam
 

@@ -150,7 +150,7 @@ Public MustInherit Class clsOfficeWindow
 
             ' Removing Close from the system menu, together with the closing handler, keeps the
             ' candidate from closing the application.
-            NativeMethods.RemoveMenu(NativeMethods.GetSystemMenu(Me.Hwnd, NativeMethods.APIBool.FALSE), NativeMethods.SC_CLOSE, NativeMethods.enmSelectMenuMethod.MF_BYCOMMAND)
+            NativeMethods.RemoveMenu(NativeMethods.GetSystemMenu(Me.Hwnd, NativeMethods.APIBool.FALSE), NativeMethods.SystemMenuItems.SC_CLOSE, NativeMethods.enmSelectMenuMethod.MF_BYCOMMAND)
 
             _EscapePropertiesAfterOpen(isRestore)
             _AddClosingHandler()
@@ -322,7 +322,7 @@ Public MustInherit Class clsOfficeWindow
     Protected Shared Sub _ZombiBuster(processName As String)
         Dim i As Int16
         For i = 1 To 16
-            Dim ret As Integer = NativeMethods.VALVITIXUtilKillProcess(processName)
+            Dim ret As Integer = NativeMethods.ECISKUtilKillProcess(processName)
             If 1 = ret Then
                 Threading.Thread.Sleep(100)
             End If
@@ -599,10 +599,10 @@ Public MustInherit Class clsOfficeWindow
                 tHwnd = NativeMethods.FindWindowEx(IntPtr.Zero, tHwnd, "CabinetWClass", Nothing)
                 If tHwnd <> IntPtr.Zero Then
                     If IsNothing(innerTitle) Then
-                        NativeMethods.PostMessage(tHwnd, NativeMethods.WM_CLOSE, 0, 0)
+                        NativeMethods.PostMessage(tHwnd, NativeMethods.PostMessages.WM_CLOSE, 0, 0)
                     Else
                         NativeMethods.GetWindowText(tHwnd, title, Len(title))
-                        If title.IndexOf(innerTitle) >= 0 Then NativeMethods.PostMessage(tHwnd, NativeMethods.WM_CLOSE, 0, 0)
+                        If title.IndexOf(innerTitle) >= 0 Then NativeMethods.PostMessage(tHwnd, NativeMethods.PostMessages.WM_CLOSE, 0, 0)
                     End If
                 Else
                     Exit Do

@@ -357,10 +357,10 @@ Public MustInherit Class clsWordQuest
     Public Overrides Sub AfterClose()
         Dim examFilePath = ""
 
-        ' Exam and Project modes name the file with ExamFileNameNew and the other modes with
+        ' The exam itself (None) and Project mode name the file with ExamFileNameNew and the other modes with
         ' ExamFileName. The result must match the "File Path" that Word stored for the comparison
         ' below to succeed.
-        If velrovikExam.ReviewMode = velrovikExam.ReviewModes.Exam OrElse velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
+        If velrovikExam.ReviewMode = velrovikExam.ReviewModes.None OrElse velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
             examFilePath = System.IO.Path.Combine(StudyCurrentFolderPath,
                 clsMosBase.ExamFileNameNew(_ExamQuest.FileName, _ExamQuest.ExamNo, _ExamQuest.QuestNo))
         Else
@@ -393,6 +393,13 @@ Public MustInherit Class clsWordQuest
     Protected ReadOnly Property _Word As clsWordWindow
         Get
             Return _App
+        End Get
+    End Property
+
+    ''' <summary>WordアプリケーションObject(_Word.Appの略記)</summary>
+    Protected ReadOnly Property App As Word.Application
+        Get
+            Return _Word.App
         End Get
     End Property
 
@@ -627,7 +634,7 @@ Public MustInherit Class clsWordQuest
 
             My.Computer.FileSystem.CreateDirectory(tempFolderPath)
             My.Computer.FileSystem.CopyFile(filePath, tempFilePath, True)
-            Using zip1 As ZipFile = ZipFile.Read(tempFilePath, Text.Encoding.GetEncoding("shift_jis")) 'Shift-JIS
+            Using zip1 As ZipFile = ZipFile.Read(tempFilePath, New ReadOptions With {.Encoding = Text.Encoding.GetEncoding("shift_jis")}) 'Shift-JIS
                 zip1.ExtractExistingFile = ExtractExistingFileAction.OverwriteSilently
                 zip1.ExtractAll(tempFolderPath)
             End Using

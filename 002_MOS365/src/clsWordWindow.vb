@@ -134,6 +134,40 @@ Partial Public Class clsWordWindow
         End Try
         Return successSave
     End Function
+    ''' <summary>名前を付けてファイルを保存する処理</summary>
+    Public Overrides Function SaveFile(ByVal fileName As String) As Boolean
+        Dim successSave As Boolean = True
+        Try
+            ' The active document is saved under fileName and from then on carries that name.
+            _Word.ActiveDocument.SaveAs2(fileName)
+        Catch ex As Exception
+            successSave = False
+        End Try
+        Return successSave
+    End Function
+    ''' <summary>ファイルを閉じる処理</summary>
+    Public Overrides Function CloseFile() As Boolean
+        Dim successClose As Boolean = True
+        Try
+            If _Word Is Nothing = False Then
+                ' Every open document is closed without saving; Word itself stays running. _Closing
+                ' uses up one close permission per document, so it is given again before each one.
+                For i As Integer = _Word.Documents.Count To 1 Step -1
+                    _CanClose = True
+                    _Word.Documents(i).Close(Word.WdSaveOptions.wdDoNotSaveChanges)
+                Next
+            End If
+        Catch ex As Exception
+            successClose = False
+        Finally
+            _CanClose = False
+        End Try
+        Return successClose
+    End Function
+    ''' <summary>閉じる操作を_Closingで受ける</summary>
+    Protected Overrides Sub _AddClosingHandler()
+        AddHandler _Word.DocumentBeforeClose, AddressOf _Closing
+    End Sub
     Private _EscZoomApp As Object
     Private _EscAppWindowPos As Object
     ''' <summary>開く前の必要なプロパティの設定</summary>

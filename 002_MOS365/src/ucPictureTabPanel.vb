@@ -13,7 +13,7 @@ Public Class ucPictureTabPanel
 
     Public Sub init(ByRef label As String, ByRef offImageFileName As String, ByRef onImageFileName As String, ByRef active As Boolean, ByRef overview As Boolean)
         Saiten.Padding = New Padding(0, -1, 0, 0)
-        Dim _dpi As clsCommon.POINTAPI = clsCommon.GetDpi()
+        Dim _dpi As clsCommon.Dpi = clsCommon.GetDpi()
         ' Height follows the horizontal DPI: 22 pixels at 96 dpi, 33 at 144 dpi.
         Me.Height = _dpi.x / 96.0F * 22
         Me.Label.Text = label

@@ -562,7 +562,7 @@ Partial Public Class velrovikExam
 
         Dim str As String = "glcnd.exe"
         ' The process is killed and given one second before the files are deleted.
-        NativeMethods.VALVITIXUtilKillProcess(str)
+        NativeMethods.ECISKUtilKillProcess(str)
 
         System.Threading.Thread.Sleep(1000)
 

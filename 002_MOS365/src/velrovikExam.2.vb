@@ -76,7 +76,7 @@ Partial Public Class velrovikExam
     Private _QuestCurrentCnt As Integer = 0                                     '現在の問題カウント
 
     Public ProjectCnt As Integer = 1											'確認用プロジェクトのカウント
-    Private bReturn As Boolean = False
+    Friend bReturn As Boolean = False
     Public bUcpicture As Boolean = False
     Public IsReset As Boolean = False
     Public ReviewMode As ReviewModes = ReviewModes.None

@@ -279,7 +279,7 @@ Partial Public Class velrovikExam
 
         ' Only a normal exam stamps a new StartDate. A review reuses the original one, so it
         ' writes into the same history folder named yyyyMMddHHmmss.
-        If ReviewMode = ReviewModes.No Then
+        If ReviewMode = ReviewModes.None Then
             _StartMenu.Exam.StartDate = DateTime.Now
         End If
         Dim strHistoryFolder As String = Path.Combine(clsMosBase.GetHistoyFolderPath, _StartMenu.Exam.StartDate.ToString("yyyyMMddHHmmss"))
@@ -434,7 +434,7 @@ Partial Public Class velrovikExam
         bkup.WriteBackupXml(_StartMenu.Exam, _QuestContainerList, Me.ReviewMode, _QuestContainerIndex)
 
         'Office操作クラスの初期化
-        For Each container In _QuestContainerList
+        For Each container As clsExamQuestContainer In _QuestContainerList
             container.ExamQuest.OfficeResult.Initialize(Me, _OfcApp, _StartMenu.StudyFolder.Path,
                                                         container.ExamQuest, IsReview, IsSeparate, IsReset)
         Next

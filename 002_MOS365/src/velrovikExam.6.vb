@@ -488,10 +488,10 @@ Partial Public Class velrovikExam
                             End If
 
                         Next i
-                        ' Tabs are looked up by name as upt1 through upt7, so all seven controls
+                        ' Tabs are looked up by name as upt1 through upt8, so all eight controls
                         ' must exist. A missing one gives Nothing from Controls, and the next line
                         ' then throws.
-                        For i = 1 To 7
+                        For i = 1 To 8
                             Dim upt As ucPictureTabPanel = CType(Me.Controls("upt" & i), ucPictureTabPanel)
                             upt.Saiten.Visible = False
                             ' The first argument is the question number of the i-th task in the

@@ -167,12 +167,12 @@ Partial Public Class velrovikExam
 
 
     ''' <summary>
-    ''' These are the same steps as upt7_Click, applied to upt8. Keep the two in step when changing
-    ''' either.
+    ''' These are the same steps as upt7_Click, applied to upt8 and the eighth task. Keep the two in
+    ''' step when changing either.
     ''' </summary>
     Private Sub upt8_Click(sender As Object, e As EventArgs) Handles upt8.ucPictureTabPanel_Click
         If IsReview = False Then
-            _QuestCurrentNum = _QuestStartNum + 6
+            _QuestCurrentNum = _QuestStartNum + 7
             allActiveOff()
             Dim quest As clsExamQuestContainer
             quest = _QuestContainerList(_QuestCurrentNum)
@@ -200,7 +200,7 @@ Partial Public Class velrovikExam
             If check = True Then
 
                 For i As Integer = 0 To _QuestContainerList.Count - 1
-                    If _QuestContainerList(i).ExamQuest.Task = 7 Then
+                    If _QuestContainerList(i).ExamQuest.Task = 8 Then
                         Dim reviewQuestContainer As clsExamQuestContainer
                         reviewQuestContainer = _QuestContainerList(i)
                         If _NowQuest.ProjectNo = reviewQuestContainer.ExamQuest.ProjectNo AndAlso _NowQuest.ExamNo = reviewQuestContainer.ExamQuest.ExamNo Then
@@ -249,7 +249,7 @@ Partial Public Class velrovikExam
             If check = True Then
 
                 For i As Integer = 0 To _QuestContainerList.Count - 1
-                    If _QuestContainerList(i).ExamQuest.Task = 7 Then
+                    If _QuestContainerList(i).ExamQuest.Task = 8 Then
                         Dim reviewQuestContainer As clsExamQuestContainer
                         reviewQuestContainer = _QuestContainerList(i)
                         If _NowQuest.ProjectNo = reviewQuestContainer.ExamQuest.ProjectNo AndAlso _NowQuest.ExamNo = reviewQuestContainer.ExamQuest.ExamNo Then
@@ -288,7 +288,7 @@ Partial Public Class velrovikExam
             If check = True Then
 
                 For i As Integer = 0 To _QuestContainerList.Count - 1
-                    If _QuestContainerList(i).ExamQuest.Task = 7 Then
+                    If _QuestContainerList(i).ExamQuest.Task = 8 Then
                         Dim reviewQuestContainer As clsExamQuestContainer
                         reviewQuestContainer = _QuestContainerList(i)
                         If _NowQuest.ProjectNo = reviewQuestContainer.ExamQuest.ProjectNo AndAlso _NowQuest.ExamNo = reviewQuestContainer.ExamQuest.ExamNo Then

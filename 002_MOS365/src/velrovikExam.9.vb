@@ -4,7 +4,6 @@ Imports log4net
 
 Imports PdfSharp
 Imports PdfSharp.Drawing
-Imports PdfSharp.Pdf
 Imports System.Windows.Controls
 Imports System.Security.Cryptography
 Imports Microsoft.VisualBasic

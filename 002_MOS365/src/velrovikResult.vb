@@ -544,8 +544,10 @@ Public Class velrovikResult
                 Me.Cursor = Cursors.WaitCursor
                 Dim document As New PdfDocument()
                 Dim page = document.AddPage()
-                ' Create an XImage from a System.Drawing.Image
-                Dim pdfImage As XImage = XImage.FromGdiPlusImage(sampleImage)
+                ' Create an XImage from a System.Drawing.Image (PNG stream)
+                Dim pngStream As New MemoryStream()
+                sampleImage.Save(pngStream, Imaging.ImageFormat.Png)
+                Dim pdfImage As XImage = XImage.FromStream(pngStream)
 
                 ' The size is set before XGraphics is created from the page, so the drawing uses
                 ' the A4 dimensions.
