@@ -102,7 +102,7 @@ Public Class Common
   Try
    ' This must run before GetDC. Otherwise a DPI-unaware process is told 96. It throws when
    ' awareness is already set or the API is absent, and is ignored so the DPI can still be read.
-   NativeMethods.SetProcessDpiAwareness(NativeMethods.ProcessDpiAwareness.PROCESS_DPI_AWARE)
+   NativeMethods.SetProcessDpiAwareness(NativeMethods.Process_DPI_Awareness.Process_System_DPI_Aware)
 
   Catch ex As Exception
 

@@ -19,6 +19,11 @@ Public Class Main
     Public Shared tmpZipPath2 As String = tmpPathBase & "\update2.zip"     ' update2.zipファイルを一時的に展開するパス
     Public Shared expactZipPath As String = tmpPathBase & "\tmp"           ' zipファイルを展開したパス
 
+    <STAThread()>
+    Public Shared Sub Main()
+        Main1()
+    End Sub
+
     ''' <summary>
     ''' Windows Forms dialogs and the WPF host need a single-threaded apartment.
     ''' </summary>

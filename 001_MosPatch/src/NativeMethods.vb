@@ -193,7 +193,7 @@ Public Class NativeMethods
     ''' Passed as nIndex to GetDeviceCaps. 96 means 100% scaling, so a return of 144 gives 144 / 96
     ''' = 150%.
     ''' </summary>
-    Friend Enum DeviceCaps As Integer
+    Friend Enum DeviceCap As Integer
         LOGPIXELSX = 88 'Logical pixels/inch in X
         LOGPIXELSY = 90 'Logical pixels/inch in Y
     End Enum
