@@ -311,6 +311,31 @@ Public MustInherit Class clsWordQuest
         SetRegValue(OfficeOptionsKey, "ExpandHeadings", 0, Microsoft.Win32.RegistryValueKind.DWord)
         MyBase.BeforeOpen(isRestore)
     End Sub
+    ''' <summary>
+    ''' BeforeCloseで戻すWordの設定を、BeforeProjectが変える前にuserSettings.xmlへ退避する
+    ''' </summary>
+    Public Overrides Sub AfterLoad(Optional isRestore As Boolean = False)
+        With _Word.App
+            WriteUserSettingsXml(_FilePath, "PrintBackgrounds", .Options.PrintBackgrounds)
+            WriteUserSettingsXml(_FilePath, "MoveFromTextColor", .Options.MoveFromTextColor)
+            WriteUserSettingsXml(_FilePath, "MoveToTextColor", .Options.MoveToTextColor)
+            WriteUserSettingsXml(_FilePath, "RevisionsBalloonShowConnectingLines", .ActiveWindow.View.RevisionsBalloonShowConnectingLines)
+            WriteUserSettingsXml(_FilePath, "RevisionsBalloonSide", .ActiveWindow.View.RevisionsBalloonSide)
+            WriteUserSettingsXml(_FilePath, "TrackFormatting", .ActiveDocument.TrackFormatting)
+            WriteUserSettingsXml(_FilePath, "RevisedPropertiesMark", .Options.RevisedPropertiesMark)
+            WriteUserSettingsXml(_FilePath, "RevisedPropertiesColor", .Options.RevisedPropertiesColor)
+            WriteUserSettingsXml(_FilePath, "InsertedTextMark", .Options.InsertedTextMark)
+            WriteUserSettingsXml(_FilePath, "InsertedTextColor", .Options.InsertedTextColor)
+            WriteUserSettingsXml(_FilePath, "DeletedTextMark", .Options.DeletedTextMark)
+            WriteUserSettingsXml(_FilePath, "DeletedTextColor", .Options.DeletedTextColor)
+            WriteUserSettingsXml(_FilePath, "TrackMoves", .ActiveDocument.TrackMoves)
+            WriteUserSettingsXml(_FilePath, "MarkupMode", .ActiveWindow.View.MarkupMode)
+            WriteUserSettingsXml(_FilePath, "RevisionsMarkup", .ActiveWindow.View.RevisionsFilter.Markup)
+            WriteUserSettingsXml(_FilePath, "RevisionsView", .ActiveWindow.View.RevisionsFilter.View)
+            WriteUserSettingsXml(_FilePath, "ShowFieldCodes", .ActiveWindow.View.ShowFieldCodes)
+        End With
+        MyBase.AfterLoad(isRestore)
+    End Sub
     Public Overrides Sub BeforeClose()
         ' ActiveDocument and ActiveWindow are used below and are unavailable when no document is
         ' open, so the method returns early.

@@ -657,7 +657,8 @@ Partial Public Class velrovikExam
 
 #Region "Officeのウィンドウサイズ固定用タイマー........................................"
     Private Sub timOfficeSize_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timOfficeSize.Tick
-        NativeMethods.GetForegroundWindow()
+        ' _setForegroundOfficeWindow compares Word's top window with this one.
+        _ForegroundWindowHandle = NativeMethods.GetForegroundWindow()
 
         ' Handles are refreshed first, so windows opened since the last tick are resized too.
         _OfcApp.RefreshWindowHandleList()

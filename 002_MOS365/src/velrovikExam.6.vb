@@ -514,7 +514,7 @@ Partial Public Class velrovikExam
                             If _NowQuest.ProjectNo = _QuestContainerList(i).ExamQuest.ProjectNo AndAlso _NowQuest.ExamNo = _QuestContainerList(i).ExamQuest.ExamNo AndAlso _NowQuest.Task = _QuestContainerList(i).ExamQuest.Task Then
                                 ' This local hides the upt1 field inside the loop. The tab is
                                 ' picked by the container's Task number, so Task must lie between
-                                ' 1 and 7.
+                                ' 1 and 8.
                                 Dim upt1 As ucPictureTabPanel = CType(Me.Controls("upt" & _QuestContainerList(i).ExamQuest.Task), ucPictureTabPanel)
                                 upt1.Saiten.Visible = False
                                 _QuestCurrentCnt += 1

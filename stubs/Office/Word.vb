@@ -1,6 +1,7 @@
 ' Stand-in for Word's object model (Microsoft.Office.Interop.Word): no registry serves the Word interop assembly,
 ' so this holds plain classes with only the members the program names. Members keep what is set on them; there is
-' no renderer, so saving copies the opened file's bytes. Collections add items with Add (see StandInCollection).
+' no renderer, so saving copies the opened file's bytes and keeps the document, which opening that file unchanged
+' gives back. Collections add items with Add (see StandInCollection).
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports Microsoft.Office.Core
@@ -60,6 +61,8 @@ Namespace Global.Microsoft.Office.Interop.Word
 
     Public Class Documents
         Inherits StandInCollection(Of Document)
+        ''' <summary>保存した文書(パスごと)。保存したときのままのファイルを開くと、保存した内容の文書になる(Wordと同じ)</summary>
+        Friend Shared ReadOnly _Saved As New Dictionary(Of String, Document)
         Private ReadOnly _App As Application
         Public Sub New(app As Application)
             _App = app
@@ -82,6 +85,8 @@ Namespace Global.Microsoft.Office.Interop.Word
                 End If
             Next
             If Not File.Exists(fullName) Then Throw New COMException("File not found: " & fullName)
+            Dim saved As Document = Nothing
+            If _Saved.TryGetValue(fullName.ToUpperInvariant(), saved) AndAlso saved._SavedTime = File.GetLastWriteTimeUtc(fullName) Then Return Add(saved)
             Dim doc As New Document With {.FullName = fullName, .Name = Path.GetFileName(fullName), ._Bytes = File.ReadAllBytes(fullName)}
             Return Add(doc)
         End Function
@@ -94,6 +99,8 @@ Namespace Global.Microsoft.Office.Interop.Word
 
     Public Class Document
         Friend _Bytes As Byte() = New Byte() {}
+        ''' <summary>最後に保存したときのファイルの書き込み時刻</summary>
+        Friend _SavedTime As Date
         Private _Content As Range
         Private _Password As String = ""
         Private _BuiltInDocumentProperties As DocumentProperties
@@ -166,7 +173,10 @@ Namespace Global.Microsoft.Office.Interop.Word
         End Sub
         ''' <summary>開いたファイルの内容をそのまま書く(スタンドインには描画がない)</summary>
         Public Sub Save()
-            If FullName <> "" AndAlso Path.IsPathRooted(FullName) Then File.WriteAllBytes(FullName, _Bytes)
+            If FullName = "" OrElse Not Path.IsPathRooted(FullName) Then Exit Sub
+            File.WriteAllBytes(FullName, _Bytes)
+            _SavedTime = File.GetLastWriteTimeUtc(FullName)
+            Documents._Saved(FullName.ToUpperInvariant()) = Me
         End Sub
         ''' <summary>拡張子がなければ既定の形式(.docx)を付けて保存し、その名前の文書になる</summary>
         Public Sub SaveAs2(Optional FileName As Object = Nothing, Optional FileFormat As Object = Nothing)
