@@ -195,4 +195,39 @@ Public Class ResultTests
         Assert.Equal(exam.GetStandardCountList().Select(Function(s) s.RightCount), opened.GetStandardCountList().Select(Function(s) s.RightCount))
         Assert.Null(New clsHistory().ReadExamXml(Key(_Start.AddDays(1))))
     End Sub
+    <Fact>
+    Public Sub RetrySelectionByHeaderAndRowCheckboxes()
+        ' _MakeQuest のつなぎ方: プロジェクト1の見出しと、その下の問題の行(問題3には再挑戦チェック済み)
+        Dim exam = Finished(2, _Start)
+        Dim categories As New clsExamQuestCategoryList
+        categories.SetCategoryList(2)
+        Dim header As New ucResultQuestCategoryHeader
+        header.SetData(0, categories.GetCategory(1, True), 1)
+        Dim project = exam.QuestList.Where(Function(q) q.ProjectNo = 1).ToList()
+        Dim rows As New List(Of ucResultQuest)
+        For i As Integer = 0 To project.Count - 1
+            rows.Add(New ucResultQuest With {.ParentHeader = header})
+            rows(i).SetData(i, i, project(i), True)
+            header.ChildReviewList.Add(Box(rows(i)))
+        Next
+        header.RefreshCheck()
+        Assert.False(Box(header).Checked)
+        ' 見出しのチェック: プロジェクトの全問題が再挑戦の対象になる
+        ClickBox(Box(header))
+        Assert.True(project.All(Function(q) q.Check))
+        ' 行のチェックを外す: その問題が外れ、見出しのチェックも外れる
+        ClickBox(Box(rows(0)))
+        Assert.False(project(0).Check)
+        Assert.True(project(1).Check)
+        Assert.False(Box(header).Checked)
+    End Sub
+
+    Private Shared Function Box(uc As UserControl) As ucPictureCheckboxPanel
+        Return CType(uc.GetType().GetProperty("pcpReview", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(uc), ucPictureCheckboxPanel)
+    End Function
+
+    Private Shared Sub ClickBox(box As ucPictureCheckboxPanel)
+        GetType(ucPictureCheckboxPanel).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+    End Sub
+
 End Class
