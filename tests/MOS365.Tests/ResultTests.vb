@@ -138,6 +138,28 @@ Public Class ResultTests
     End Sub
 
     <Fact>
+    Public Sub PrintLayoutTakesEveryExam()
+        ' velrovikResult の印刷と同じく既定のインスタンス (My.Forms) を使い、Load の _MakeQuest と _MakeExam を呼ぶ (_MakeStandard と AdjustFont は GetDpi)
+        Dim forms = GetType(clsExam).Assembly.GetType("MOS365.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim formProp = Function(name As String) forms.GetType().GetProperty(name)
+        For Each n In {1S, 2S, 3S, 4S, 5S, clsMosBase.ExamRandomNo}
+            Dim exam = Finished(n, _Start)
+            Assert.Equal(35, exam.QuestList.Count)
+            CType(formProp("velrovikStartMenu").GetValue(forms), velrovikStartMenu).Exam = exam
+            Dim print = CType(formProp("velrovikPrintResult").GetValue(forms), velrovikPrintResult)
+            GetType(velrovikPrintResult).GetField("_StartMenu", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(print, formProp("velrovikStartMenu").GetValue(forms))
+            For Each make In {"_MakeQuest", "_MakeExam"}
+                GetType(velrovikPrintResult).GetMethod(make, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(print, Nothing)
+            Next
+            ' 35 問と各プロジェクトの見出しが 2 列に収まる
+            Dim rows = {print.Controls.Find("pnlQuestList", True)(0), print.Controls.Find("pnlQuestList2", True)(0)}.SelectMany(Function(p) p.Controls.OfType(Of ucPrintResultQuest)()).ToList()
+            Assert.Equal(35 + exam.QuestList.Select(Function(q) q.ExamNo * 100 + q.ProjectNo).Distinct().Count(), rows.Count)
+            Assert.All(rows, Sub(r) Assert.True(r.Bottom <= r.Parent.Height))
+            formProp("velrovikPrintResult").SetValue(forms, Nothing)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub HistoryListsNewestFirstAndKeepsTen()
         Dim exam = Finished(2, _Start)
         For i = 0 To 10

@@ -11,7 +11,6 @@ Public Class StartMenuTests
     Public Sub ChosenExamStartsWithItsTasks()
         Using menu As New velrovikStartMenu
             Dim buttons = Enumerable.Range(1, 6).Select(Function(n) CType(menu.Controls.Find("pcpExam0" & n, True)(0), ucPictureCheckboxPanel)).ToList()
-            Dim taskCounts = New Integer() {24, 35, 35, 28, 35}
             For n = 1 To 6
                 buttons(n - 1).Checked = True       ' クリックは MouseUp の前に Checked を切り替える
                 Inv(menu, "pcpExam_MouseUp", buttons(n - 1), New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
@@ -24,7 +23,7 @@ Public Class StartMenuTests
                 Assert.Equal(examNo, exam.ExamNo)
                 If n = 6 Then Continue For
                 Assert.Equal("模擬試験 " & n, exam.ReadHead)
-                Assert.Equal(taskCounts(n - 1), exam.QuestList.Count)
+                Assert.Equal(35, exam.QuestList.Count)
                 Assert.All(exam.QuestList, Sub(q) Assert.Equal(String.Format("Q{0}_{1:00}", n, q.QuestNo), q.OfficeResult.GetType().Name))
             Next
         End Using
