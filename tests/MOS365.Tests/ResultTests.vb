@@ -145,9 +145,10 @@ Public Class ResultTests
         For Each n In {1S, 2S, 3S, 4S, 5S, clsMosBase.ExamRandomNo}
             Dim exam = Finished(n, _Start)
             Assert.Equal(35, exam.QuestList.Count)
-            CType(formProp("velrovikStartMenu").GetValue(forms), velrovikStartMenu).Exam = exam
+            Dim menu = CType(formProp("velrovikStartMenu").GetValue(forms), velrovikStartMenu)
+            menu.Exam = exam
             Dim print = CType(formProp("velrovikPrintResult").GetValue(forms), velrovikPrintResult)
-            GetType(velrovikPrintResult).GetField("_StartMenu", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(print, formProp("velrovikStartMenu").GetValue(forms))
+            GetType(velrovikPrintResult).GetField("_StartMenu", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(print, menu)
             For Each make In {"_MakeQuest", "_MakeExam"}
                 GetType(velrovikPrintResult).GetMethod(make, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(print, Nothing)
             Next
