@@ -64,10 +64,10 @@ Public Class InstallInfo
 
             ' The 64-bit view is opened explicitly so a 32-bit process is not redirected under
             ' WOW6432Node.
-            Dim regkey As Microsoft.Win32.RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
+            Using regkey As Microsoft.Win32.RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
             Dim registryPath As String = String.Format("HKEY_LOCAL_MACHINE\SOFTWARE\PELVITIA LEARNING MEDIA\{0}\", ProductsCommon.PG_NAME)
             ' The product key must exist here, because regdata is used without a Nothing check.
-            Dim regdata As RegistryKey = regkey.OpenSubKey(registryPath.Replace("HKEY_LOCAL_MACHINE\", ""))
+            Using regdata As RegistryKey = regkey.OpenSubKey(registryPath.Replace("HKEY_LOCAL_MACHINE\", ""))
 
             Dim obj3 As Object
             Dim obj4 As Object
@@ -92,6 +92,8 @@ Public Class InstallInfo
             Me.ProductOption = obj5.ToString
             ' This is set last, so IsInstall is True only after every read above has succeeded.
             Me.IsInstall = True
+            End Using
+            End Using
 
         End If
 
