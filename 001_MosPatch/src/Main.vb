@@ -46,7 +46,7 @@ Public Class Main
 
             Dim updateText As String = GetUpdateText()     ' update.txtの内容を取得
 
-            Dim messageDialog As Object = New dlgMessage
+            Dim messageDialog As Object = dlgMessage
             Common.AdjustFont(messageDialog, Nothing)
 
             Dim dpiX As Double = Common.GetDpi().x / 96 ' DPI取得
