@@ -100,7 +100,7 @@ Public Class NativeMethods
 
     ' PostMessageメソッドの第2引数(wMsg)にて使われる定数
     Friend Enum PostMessages As Integer
-        WM_SETFOCUS = &H6
+        WM_SETFOCUS = &H7
         WM_NCHITTEST = &H84
         ''' <summary>
         ''' When posted, WM_CLOSE is queued and PostMessage returns before the target window has
@@ -259,7 +259,7 @@ Public Class NativeMethods
     ' SHFILEINFO構造体 定義
     Friend Structure SHFILEINFO
         Dim hIcon As IntPtr                                ' : icon
-        Dim iIcon As IntPtr                                ' : icoIndex
+        Dim iIcon As Integer                               ' : icoIndex
         Dim dwAttributes As Integer                        ' : SFGAO_ flags
         ''' <summary>
         ''' The fixed lengths 260 and 80 define the native layout. cbFileInfo should be
@@ -305,9 +305,9 @@ Public Class NativeMethods
 
     ' RegCreateKeyEx、RegSetValueEx API用 SECURITY_ATTRIBUTES 構造体
     Friend Structure SECURITY_ATTRIBUTES
-        Dim nLength As Long
-        Dim lpSecurityDescriptor As Long
-        Dim bInheritHandle As Long
+        Dim nLength As Integer
+        Dim lpSecurityDescriptor As IntPtr
+        Dim bInheritHandle As Integer
     End Structure
 #End Region
 
@@ -504,8 +504,8 @@ Public Class NativeMethods
         ByVal lpClass As String, _
         ByVal dwOptions As Integer, _
         ByVal samDesired As Integer, _
-        ByVal lpSecurityAttributes As SECURITY_ATTRIBUTES, _
-        ByVal phkResult As Integer, _
+        ByRef lpSecurityAttributes As SECURITY_ATTRIBUTES, _
+        ByRef phkResult As IntPtr, _
         ByRef lpdwDisposition As Integer) As Integer
 
     ' レジストリにキーの値をセットする
@@ -514,7 +514,7 @@ Public Class NativeMethods
         ByVal lpValueName As String, _
         ByVal Reserved As Integer, _
         ByVal dwType As Integer, _
-        <MarshalAs(UnmanagedType.AnsiBStr)> ByRef szData As String, _
+        <MarshalAs(UnmanagedType.AnsiBStr)> ByVal szData As String, _
         ByVal cbData As Integer) As Integer
 
     ' レジストリを開く
