@@ -77,12 +77,12 @@ Public Class Main
 
             ' インストールされているプログラムのバージョンと、これから適用しようとしているバージョンが
             ' 同じまたは、インストールされているプログラムの方が新しい場合は終了する
-            Dim installVer As String = installVerArr(0) & installVerArr(1)
-            ' Only the first two parts are joined and compared as text; "1.001.05" gives "1001",
+            Dim installVer As String = installVerArr(0) & "." & installVerArr(1)
+            ' Only the first two parts are compared, part by part as numbers; "1.001.05" gives "1.001",
             ' so a difference in the third part never starts an update.
-            Dim updateVer As String = updateVerArr(0) & updateVerArr(1)
+            Dim updateVer As String = updateVerArr(0) & "." & updateVerArr(1)
 
-            If installVer >= updateVer Then
+            If UpdateProcess.CompareVer(installVer, updateVer) >= 0 Then
                 ' すでにプログラムは更新されています。
                 ' プログラムの更新は必要ありません。
                 dlgMessage.ShowDialog("すでにプログラムは更新されています。" & vbCrLf & "プログラムの更新は必要ありません。", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -57,24 +57,23 @@ Public Class UpdateProcess
         updateRegistryList = New List(Of UpdateRegistryInfo)
         updateTargetCount = 0
 
-        ' Dots are removed and the versions are compared as text. "1.2.0" becomes "120", and an
-        ' item at "1.3.0" ("130") sorts at or after it, so it is kept. An item at the installed
-        ' version is also kept.
-        Dim intInstallVer = Me.installInfoData.InstallerVersion.Replace(".", "")
+        ' Versions are compared part by part as numbers. An item at "1.3.0" is at or after
+        ' "1.2.0", so it is kept. An item at the installed version is also kept.
+        Dim intInstallVer = Me.installInfoData.InstallerVersion
 
         'アップデートリストからインストールしてあるものを除外したリストを作成
         '未実行のリスト作成
         For Each item In updateInfoData.UpdateFilesInfoList
-            Dim value = item.TargetVer.Replace(".", "")
-            If intInstallVer.CompareTo(value) <= 0 Then
+            Dim value = item.TargetVer
+            If CompareVer(intInstallVer, value) <= 0 Then
                 '大きいのでアップデート対象
                 Me.updateFileList.Add(item)
             End If
         Next
 
         For Each item In updateInfoData.UpdateRegistryInfoList
-            Dim value = item.TargetVer.Replace(".", "")
-            If intInstallVer.CompareTo(value) <= 0 Then
+            Dim value = item.TargetVer
+            If CompareVer(intInstallVer, value) <= 0 Then
                 '大きいのでアップデート対象
                 If installInfoData.Is32Bit AndAlso item.TargetBit = "1" Then Continue For '32bit指定なのに64bitOS
                 If Not installInfoData.Is32Bit AndAlso item.TargetBit = "2" Then Continue For '64bitit指定なのに32bitOS
@@ -183,9 +182,8 @@ Public Class UpdateProcess
             relativePath = Strings.Left(relativeFilePath, pos)
         End If
 
-        ' This is an implicit string-to-Integer conversion. "1.2.5" gives 125, and a part that is
-        ' not a digit throws.
-        Dim tmpUpdateVer As Integer = ufi.TargetVer.Replace(".", "")
+        ' The version is kept as text and compared part by part as numbers.
+        Dim tmpUpdateVer As String = ufi.TargetVer
 
         Select Case ufi.Operation
             Case "add", "mod"
@@ -199,9 +197,9 @@ Public Class UpdateProcess
                     Dim chk As String = item.Replace(tmpDir & "\files\", "")
                     If chk = relativeFilePath Then
                         ' This copies only when the installed version is below the item version,
-                        ' which is at or below the update version. With 120 installed and 130 as
-                        ' the update, item 125 is copied and item 120 is not.
-                        If tmpUpdateVer > CInt(Me.installInfoData.InstallVer.Replace(".", "")) AndAlso tmpUpdateVer <= CInt(Me.updateInfoData.Version.Replace(".", "")) Then
+                        ' which is at or below the update version. With 1.2.0 installed and 1.3.0 as
+                        ' the update, item 1.2.5 is copied and item 1.2.0 is not.
+                        If CompareVer(tmpUpdateVer, Me.installInfoData.InstallVer) > 0 AndAlso CompareVer(tmpUpdateVer, Me.updateInfoData.Version) <= 0 Then
                             '追加ファイルのバージョンがアップデートバージョンより大きく、アップデートファイルのバージョンより小さいか同じなら上書きしておく
                             My.Computer.FileSystem.CopyFile(tmpDir & "\files\" & relativeFilePath, newFilePath, True)
                         End If
@@ -210,7 +208,7 @@ Public Class UpdateProcess
                 Next
             Case "del"
                 If IO.File.Exists(newFilePath) Then
-                    If tmpUpdateVer > CInt(Me.installInfoData.InstallVer.Replace(".", "")) AndAlso tmpUpdateVer <= CInt(Me.updateInfoData.Version.Replace(".", "")) Then
+                    If CompareVer(tmpUpdateVer, Me.installInfoData.InstallVer) > 0 AndAlso CompareVer(tmpUpdateVer, Me.updateInfoData.Version) <= 0 Then
                         '削除ファイルのバージョンがアップデートバージョンより大きく、アップデートファイルのバージョンより小さいか同じなら削除する
                         IO.File.Delete(newFilePath)
                     End If
@@ -221,16 +219,27 @@ Public Class UpdateProcess
 
     End Sub
 
+    Friend Shared Function CompareVer(ByVal a As String, ByVal b As String) As Integer
+        Dim pa = a.Split("."c)
+        Dim pb = b.Split("."c)
+        For i = 0 To Math.Max(pa.Length, pb.Length) - 1
+            Dim va As Double = If(i < pa.Length, Val(pa(i)), 0)
+            Dim vb As Double = If(i < pb.Length, Val(pb(i)), 0)
+            If va <> vb Then Return va.CompareTo(vb)
+        Next
+        Return 0
+    End Function
+
     Private Sub UpdateRegistry(ByVal uri As UpdateRegistryInfo)
 
         Dim relativeReg As String = uri.Path.Replace("HKEY_LOCAL_MACHINE\", "")
-        Dim tmpUpdateVer As Integer = uri.TargetVer.Replace(".", "")
+        Dim tmpUpdateVer As String = uri.TargetVer
 
         Select Case uri.Operation
             Case "add", "mod"
                 ' Items outside the installed-to-update window are dropped without writing
                 ' anything.
-                If Not (tmpUpdateVer > CInt(Me.installInfoData.InstallVer.Replace(".", "")) AndAlso tmpUpdateVer <= CInt(Me.updateInfoData.Version.Replace(".", ""))) Then Exit Sub
+                If Not (CompareVer(tmpUpdateVer, Me.installInfoData.InstallVer) > 0 AndAlso CompareVer(tmpUpdateVer, Me.updateInfoData.Version) <= 0) Then Exit Sub
                 Select Case uri.ValueKind
                     Case "1"
                         SetRegValue(relativeReg, uri.KeyName, uri.KeyValue, RegistryValueKind.String)
@@ -251,11 +260,11 @@ Public Class UpdateProcess
                 End Select
             Case "del"
                 ' CreateSubKey creates the key even when no value ends up being deleted.
-                ' DeleteValue throws if the value is absent.
+                ' An absent value is skipped.
                 Dim regkey As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64).CreateSubKey(relativeReg)
-                If Not IsNothing(regkey) AndAlso tmpUpdateVer > CInt(Me.installInfoData.InstallVer.Replace(".", "")) AndAlso tmpUpdateVer <= CInt(Me.updateInfoData.Version.Replace(".", "")) Then
+                If Not IsNothing(regkey) AndAlso CompareVer(tmpUpdateVer, Me.installInfoData.InstallVer) > 0 AndAlso CompareVer(tmpUpdateVer, Me.updateInfoData.Version) <= 0 Then
                     '削除値のバージョンがアップデートバージョンより大きく、アップデートファイルのバージョンより小さいか同じなら削除する
-                    regkey.DeleteValue(uri.KeyName)
+                    regkey.DeleteValue(uri.KeyName, False)
                 End If
                 If Not IsNothing(regkey) Then regkey.Close()
         End Select
@@ -290,8 +299,8 @@ Public Class UpdateProcess
         Dim result As Boolean = False
         Dim regkey As Microsoft.Win32.RegistryKey = Nothing
         Try
-            ' A missing key is not created. It returns False, and so does any exception.
-            regkey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64).OpenSubKey(key, True)
+            ' A missing key is created. Any exception returns False.
+            regkey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64).CreateSubKey(key)
             If Not IsNothing(regkey) Then
                 regkey.SetValue(name, value, valueKind)
                 result = True

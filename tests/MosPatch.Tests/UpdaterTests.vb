@@ -166,4 +166,23 @@ Public Class UpdaterTests
         Assert.Null(ProductKeyOpened().GetValue("Bit" & skipped))
     End Sub
 
+    <Fact>
+    Public Sub UpdateProcess_ComparesVersionsPartByPart_AndAppliesRegistryItemsToNewOrAbsentNames()
+        ' 1.2.10 は 1.2.9 より新しく 1.3.0 以下なので窓の中にある
+        File.WriteAllText(installDir & "old.txt", "old")
+        Dim newKey = ProductKey & Guid.NewGuid().ToString("N") & ""
+        Dim updateInfo As New UpdateInfo() With {.Version = "1.3.0"}
+        updateInfo.UpdateFilesInfoList.Add(New UpdateFileInfo() With {.Operation = "del", .Path = "old.txt", .TargetVer = "1.2.10"})
+        updateInfo.UpdateRegistryInfoList.Add(New UpdateRegistryInfo() With {
+            .Operation = "del", .Path = HKLM & ProductKey, .KeyName = "Absent", .TargetBit = "0", .TargetVer = "1.2.10"})
+        updateInfo.UpdateRegistryInfoList.Add(New UpdateRegistryInfo() With {
+            .Operation = "add", .Path = HKLM & newKey, .KeyName = "Added", .KeyValue = "1", .ValueKind = "1", .TargetBit = "0", .TargetVer = "1.2.10"})
+
+        Dim update = RunUpdate(updateInfo, New InstallInfo() With {.InstallVer = "1.2.9", .InstallPath = installDir})
+
+        Assert.False(File.Exists(installDir & "old.txt"))
+        Assert.Equal(100, update.CompleteRate)
+        Assert.Equal("1", Registry.LocalMachine.CreateSubKey(newKey).GetValue("Added"))
+    End Sub
+
 End Class
