@@ -16,7 +16,7 @@ Public Class NativeMethods
     ''' </summary>
     Friend Structure SHFILEINFO
         Public hIcon As IntPtr
-        Public iIcon As IntPtr
+        Public iIcon As Integer
         Public dwAttributes As Integer
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=260)> Public szDisplayName As String
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
@@ -77,7 +77,7 @@ Public Class NativeMethods
         ''' Window messages and virtual-key codes share this enum; the VK_ members belong in wParam,
         ''' never in wMsg.
         ''' </summary>
-        WM_SETFOCUS = &H6&          '選択されたときに送信される
+        WM_SETFOCUS = &H7&          '選択されたときに送信される
         WM_NCHITTEST = &H84&        'クライアントエリアの座標
         WM_CLOSE = &H10&
         WM_KEYDOWN = &H100&
@@ -370,9 +370,9 @@ Public Class NativeMethods
 
     'レジストリファンクションにセットすると、読み込み/書込・ファイルアクセス権の設定が可能
     Friend Structure SECURITY_ATTRIBUTES
-        Dim nLength As Long
-        Dim lpSecurityDescriptor As Long
-        Dim bInheritHandle As Long
+        Dim nLength As Integer
+        Dim lpSecurityDescriptor As IntPtr
+        Dim bInheritHandle As Integer
     End Structure
 
     Friend Enum HKeyConstants
@@ -438,7 +438,7 @@ Public Class NativeMethods
 
 
     'レジストリキーの新規作成
-    Friend Declare Function RegCreateKeyEx Lib "advapi32" Alias "RegCreateKeyExA" (ByVal hKey As HKeyConstants, ByVal lpSubKey As String, ByVal Reserved As Integer, ByVal lpClass As String, ByVal dwOptions As Integer, ByVal samDesired As Integer, ByVal lpSecurityAttributes As SECURITY_ATTRIBUTES, ByVal phkResult As Integer, ByRef lpdwDisposition As Integer) As Integer
+    Friend Declare Function RegCreateKeyEx Lib "advapi32" Alias "RegCreateKeyExA" (ByVal hKey As HKeyConstants, ByVal lpSubKey As String, ByVal Reserved As Integer, ByVal lpClass As String, ByVal dwOptions As Integer, ByVal samDesired As Integer, ByRef lpSecurityAttributes As SECURITY_ATTRIBUTES, ByRef phkResult As IntPtr, ByRef lpdwDisposition As Integer) As Integer
 
     '文字及びデータを格納する場合用
     Friend Declare Function RegSetValueEx Lib "advapi32" Alias "RegSetValueExA" (ByVal hKey As IntPtr, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByRef szData As String, ByVal cbData As Integer) As Integer
