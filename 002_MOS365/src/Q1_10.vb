@@ -50,7 +50,7 @@ Public Class Q1_10
 
                     idx = doc.Range.Text.IndexOf("防犯の落とし穴は")
                     ' The table must start after the text 防犯の落とし穴は.
-                    result.AddResult(tb3.Range.Start > idx)
+                    result.AddResult(idx >= 0 AndAlso tb3.Range.Start > idx)
 
                 Else
                     result.AddResult(False)
