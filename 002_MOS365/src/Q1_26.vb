@@ -23,6 +23,7 @@ Public Class Q1_26
                     Threading.Thread.Sleep(500)
                     count += 1
                     If count = 3 Then
+                        _App.Enabled = False
                         Exit Do
                     End If
                     _App.Enabled = False
