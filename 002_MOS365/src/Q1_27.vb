@@ -243,6 +243,15 @@ Public Class Q1_27
                 Dim fileName As String = ""
                 Dim fileNameTKNG As String = ""
                 Dim fileTKNbackup As String = ""
+                If Not _IsReview Or velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
+                    fileNameDocx = Path.Combine(sSourceFolder, "mogi1-project7.docx")
+                    fileName = Path.Combine(sSourceFolder, "mogi1-project7.doc")
+                    fileNameTKNG = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data\1\mogi1-project7.doc")
+                Else
+                    fileNameDocx = Path.Combine(sSourceFolder, "mogi1-27.docx")
+                    fileName = Path.Combine(sSourceFolder, "mogi1-27.doc")
+                    fileNameTKNG = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data\1\examfile\1-27.doc")
+                End If
                 If Not .ExamEnd Then
                     ' This follows the same save sequence as AfterProject, then reopens the
                     ' document so the saved file is what gets marked.
@@ -253,15 +262,6 @@ Public Class Q1_27
                     _App.CloseFile()
 
                     Dim backupFname As String = Path.Combine(sSourceFolder, userfileName)
-                    If Not _IsReview Or velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
-                        fileNameDocx = Path.Combine(sSourceFolder, "mogi1-project7.docx")
-                        fileName = Path.Combine(sSourceFolder, "mogi1-project7.doc")
-                        fileNameTKNG = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data\1\mogi1-project7.doc")
-                    Else
-                        fileNameDocx = Path.Combine(sSourceFolder, "mogi1-27.docx")
-                        fileName = Path.Combine(sSourceFolder, "mogi1-27.doc")
-                        fileNameTKNG = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data\1\examfile\1-27.doc")
-                    End If
                     Try
                         If File.Exists(fileNameDocx) Then
                             _App.OpenFile(fileNameDocx)
