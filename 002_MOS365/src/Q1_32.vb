@@ -53,10 +53,11 @@ Public Class Q1_32
                 filePathToBeOpen = Path.Combine(StudyCurrentFolderPath, userfileName)
                 filebacup = Path.Combine(fPath_backup, userfileName)
                 ' The learner's file is restored from backup only when its name differs from the
-                ' default docx. File.Copy here does not overwrite, so it throws if
-                ' filePathToBeOpen already exists.
+                ' default docx. An existing filePathToBeOpen is kept and not overwritten.
                 If File.Exists(filebacup) AndAlso userfileName <> fileName Then
-                    IO.File.Copy(filebacup, filePathToBeOpen)
+                    If Not File.Exists(filePathToBeOpen) Then
+                        IO.File.Copy(filebacup, filePathToBeOpen)
+                    End If
                 Else
                     ' With no backup, a differently named learner file is still opened only after
                     ' the exam has ended and only while the file exists. Otherwise the default
