@@ -65,7 +65,10 @@ Public Class Q1_35
                 ' The base exercise file is never restored from backup. If a differently named
                 ' file was recorded but has no backup, fall back as if no file had been recorded.
                 If File.Exists(backupExamFile) AndAlso userfileName <> _file Then
-                    File.Copy(backupExamFile, examFile)
+                    ' A file already in the study folder wins over its backup.
+                    If Not File.Exists(examFile) Then
+                        File.Copy(backupExamFile, examFile)
+                    End If
                 Else
                     If userfileName <> _file Then
                         receiptExists = False
@@ -353,6 +356,11 @@ Public Class Q1_35
                 If File.Exists(resFile) = True Then
                     _App.OpenFile(resFile)
                 Else
+                    If _IsReview = False Or velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
+                        examFile = Path.Combine(StudyCurrentFolderPath, "mogi1-project9.docx")
+                    Else
+                        examFile = Path.Combine(StudyCurrentFolderPath, "mogi1-35.docx")
+                    End If
                     _App.OpenFile(examFile)
 
                 End If
