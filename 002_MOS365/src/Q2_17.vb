@@ -20,6 +20,7 @@ Public Class Q2_17
           Dim sa1 As Integer = 0
           Dim sa2 As Integer = 0
           For shi As Integer = 1 To .InlineShapes.Count
+            If Not .InlineShapes(shi).HasSmartArt Then Continue For
             If .InlineShapes(shi).SmartArt.Layout.Category = "list" AndAlso .InlineShapes(shi).AlternativeText = "パスワードの設定" Then
               sa1 = shi
             ElseIf .InlineShapes(shi).SmartArt.Layout.Category = "list" AndAlso .InlineShapes(shi).AlternativeText = "パスワードの管理" Then

@@ -683,6 +683,11 @@ Namespace Global.Microsoft.Office.Interop.Word
         Public Property AlternativeText As String = ""
         Public Property Fill As New FillFormat
         Public Property Glow As New GlowFormat
+        Public ReadOnly Property HasSmartArt As Boolean
+            Get
+                Return Type = WdInlineShapeType.wdInlineShapeSmartArt
+            End Get
+        End Property
         Public Property Height As Single
         Public Property Line As New LineFormat
         Public Property Range As New Range
