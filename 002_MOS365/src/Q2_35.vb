@@ -18,10 +18,15 @@ Public Class Q2_35
 
         logger.Info("QE01")
 
+        Dim originalMarkup As WdRevisionsMarkup
+        Dim originalView As WdRevisionsView
+        Dim filterSaved As Boolean = False
+
         Try
             ' The user's revision display settings are saved here and put back after scoring.
-            Dim originalMarkup = _Word.App.ActiveWindow.View.RevisionsFilter.Markup
-            Dim originalView = _Word.App.ActiveWindow.View.RevisionsFilter.View
+            originalMarkup = _Word.App.ActiveWindow.View.RevisionsFilter.Markup
+            originalView = _Word.App.ActiveWindow.View.RevisionsFilter.View
+            filterSaved = True
 
             _Word.App.ScreenUpdating = False
             ' A fixed markup and view are set before revisions are read, so scoring always runs
@@ -64,13 +69,19 @@ Public Class Q2_35
                 clsResult.AddResult(doc.TrackRevisions = False)
             End If
 
-            _Word.App.ActiveWindow.View.RevisionsFilter.Markup = originalMarkup
-            _Word.App.ActiveWindow.View.RevisionsFilter.View = originalView
-
         Catch ex As Exception
             logger.Warn("QE03")
             clsResult.AddResult(False)
         Finally
+            If filterSaved Then
+                Try
+                    _Word.App.ActiveWindow.View.RevisionsFilter.Markup = originalMarkup
+                    _Word.App.ActiveWindow.View.RevisionsFilter.View = originalView
+                Catch ex As Exception
+                    logger.Warn("QE03")
+                    clsResult.AddResult(False)
+                End Try
+            End If
             ' Screen updating is restored even after a failure. Its own error is ignored so that
             ' it cannot change the score.
             Try
