@@ -50,9 +50,11 @@ Public Class Q3_15
     If isStudy = True Then
       backupstudyfile = Path.Combine(StudyCurrentFolderPath, userfileName)
       origstudyfile = Path.Combine(UserBackupFolder, userfileName)
-      ' File.Copy without overwrite raises if the study folder already holds a file of that name.
+      ' A file already in the study folder wins over its backup.
       If File.Exists(origstudyfile) AndAlso Not userfileName = examTaskFileName Then
-        File.Copy(origstudyfile, backupstudyfile)
+        If Not File.Exists(backupstudyfile) Then
+          File.Copy(origstudyfile, backupstudyfile)
+        End If
       Else
         If Not userfileName = examTaskFileName Then
           isStudy = False
@@ -360,6 +362,11 @@ Public Class Q3_15
         End Try
         _App.CanNotClose()
       Else
+        If _IsReview = False Or velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
+          strExamFile = Path.Combine(StudyCurrentFolderPath, "mogi3-project4.docx")
+        Else
+          strExamFile = Path.Combine(StudyCurrentFolderPath, "mogi3-15.docx")
+        End If
         If File.Exists(origTemplate) Then
           _App.OpenFile(origTemplate)
         Else
