@@ -50,7 +50,7 @@ Public Class Q3_23
                 For i As Integer = 1 To doc.InlineShapes.Count
                     ' The first inline shape whose layout category is list is used. Later list
                     ' SmartArt is ignored.
-                    If doc.InlineShapes(i).SmartArt.Layout.Category = "list" Then
+                    If doc.InlineShapes(i).HasSmartArt AndAlso doc.InlineShapes(i).SmartArt.Layout.Category = "list" Then
                         index = i
                         Exit For
                     End If
