@@ -30,7 +30,7 @@ Partial Public Class Q4_07
                 Dim cntTryDeleteComments As Integer = 0
 
                 ' Sends Esc at most three times, 500 ms apart (up to 1.5 s), while the selection
-                ' still holds a comment. Exiting on the third try leaves _App enabled.
+                ' still holds a comment. Exiting on the third try leaves _App disabled.
                 While _Word.App.ActiveDocument.ActiveWindow.ActivePane.Selection.Comments.Count <> 0
 
                     _App.Enabled = True
@@ -39,6 +39,7 @@ Partial Public Class Q4_07
                     cntTryDeleteComments += 1
 
                     If cntTryDeleteComments = 3 Then
+                        _App.Enabled = False
                         Exit While
                     End If
 
