@@ -93,12 +93,12 @@ Public Class Q5_01
             Try
                 If IO.File.Exists(guideFilePathPop_From) = True Then
                     ' Opening order is: the guide file in the study folder, then the learner's
-                    ' file opened directly from the backup folder, then the macro document.
+                    ' file in the study folder, then the macro document.
                     _Word.App.Documents.Open(guideFilePathPop_From, PasswordDocument:="1234")
                 Else
 
                     If isExisItem = True Then
-                        _Word.App.Documents.Open(guideFilePopTo, PasswordDocument:="1234")
+                        _Word.App.Documents.Open(guideFilePopFrom, PasswordDocument:="1234")
                     Else
                         _Word.App.Documents.Open(wordfilepath, PasswordDocument:="1234")
                     End If
@@ -110,7 +110,7 @@ Public Class Q5_01
                     If (frm.ExamListForm.Visible = True) Then
                         frm.ExamListForm.Dispose()
                     End If
-                    _App.OpenFile(guideFilePopFrom)
+                    _App.OpenFile(If(IO.File.Exists(guideFilePathPop_From), guideFilePathPop_From, guideFilePopFrom))
                 Else
                     ' Overwrites any damaged study-folder copy with the packaged one before trying
                     ' to open it again.
@@ -351,16 +351,16 @@ Public Class Q5_01
 
                 Dim wdoc As Word.Document = _Word.App.ActiveDocument
 
+                If _IsReview = False Or velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
+                    wordfilepath = IO.Path.Combine(Me.StudyCurrentFolderPath, "mogi5-project1.docm")
+                    copyfilepath = IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "data\5\mogi5-project1.docm")
+                Else
+                    wordfilepath = IO.Path.Combine(Me.StudyCurrentFolderPath, "mogi5-01.docm")
+                    copyfilepath = IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "data\5\examfile\5-01.docm")
+                End If
                 If frm.ExamEnd = False Then
                     userfileName = wdoc.Name
                     writeToXML()
-                    If _IsReview = False Or velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
-                        wordfilepath = IO.Path.Combine(Me.StudyCurrentFolderPath, "mogi5-project1.docm")
-                        copyfilepath = IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "data\5\mogi5-project1.docm")
-                    Else
-                        wordfilepath = IO.Path.Combine(Me.StudyCurrentFolderPath, "mogi5-01.docm")
-                        copyfilepath = IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "data\5\examfile\5-01.docm")
-                    End If
                     ' Compares the active document's full path with the guide file under the
                     ' learner's desktop folder. If another document is active, it is closed and
                     ' the guide file is opened so that it is the one scored.
