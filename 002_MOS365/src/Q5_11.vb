@@ -19,9 +19,9 @@ Public Class Q5_11
         logger.Info("QE01")
         Try
             With App.ActiveDocument.Sections(1)
-                ' Passes if the header is right-aligned, or if the footer alignment equals
+                ' Passes if the header is right-aligned, or if the header alignment equals
                 ' 9999999.
-                lst.AddResult(.Headers(Word.WdHeaderFooterIndex.wdHeaderFooterPrimary).Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphRight Or .Footers(Word.WdHeaderFooterIndex.wdHeaderFooterPrimary).Range.ParagraphFormat.Alignment = 9999999)
+                lst.AddResult(.Headers(Word.WdHeaderFooterIndex.wdHeaderFooterPrimary).Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphRight Or .Headers(Word.WdHeaderFooterIndex.wdHeaderFooterPrimary).Range.ParagraphFormat.Alignment = 9999999)
                 lst.AddResult(.Headers(Word.WdHeaderFooterIndex.wdHeaderFooterPrimary).Range.Text = "あかね台不動産販売" & vbCr)
 
                 Dim footerNg As Boolean = False
