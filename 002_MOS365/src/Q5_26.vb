@@ -18,10 +18,11 @@ Public Class Q5_26
     Private revisionSetting As Integer = -1
 
     Public Overrides Sub BeforeProject(isTask As Boolean)
-        ' A failure in the base setup is swallowed so the view settings below are still applied.
+        ' A failure in the base setup is logged and swallowed so the view settings below are still applied.
         Try
             MyBase.BeforeProject(isTask)
         Catch ex As Exception
+            logger.Error("BeforeProject", ex)
         End Try
 
         If isTask Then
