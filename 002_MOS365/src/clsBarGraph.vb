@@ -7,6 +7,7 @@ Public Class clsBarGraph
     Public _NumberImageList() As Image = Nothing
     Public _PercentImage As Image = Nothing
     Private _NumberSize As Size
+    Private _GraphImage As Bitmap = Nothing
 
     Public Sub New(ByVal canvas As PictureBox)
         _Canvas = canvas
@@ -34,13 +35,15 @@ Public Class clsBarGraph
 
     ''' <summary>
     ''' Draws a fresh bitmap sized to the canvas and assigns it to the canvas image, so any
-    ''' earlier graph is replaced. The bitmap stays in use by the canvas, so only the brush, pen
-    ''' and graphics are disposed at the end.
+    ''' earlier graph is replaced and the bitmap drawn before is disposed. The new bitmap stays in
+    ''' use by the canvas, so only the brush, pen and graphics are disposed at the end.
     ''' </summary>
     Public Sub WriteGraph(ByVal rate As Integer)
 
         Dim bm As Bitmap = New Bitmap(_Canvas.Size.Width, _Canvas.Size.Height)
         _Canvas.Image = bm
+        If Not IsNothing(_GraphImage) Then _GraphImage.Dispose()
+        _GraphImage = bm
         Dim g As Graphics = Graphics.FromImage(_Canvas.Image)
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
