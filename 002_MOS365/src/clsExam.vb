@@ -619,10 +619,8 @@ Public Class clsExam
         Dim rnd As New Random
         Dim pjIdx As Integer = 1
         While sdata.Count < data.Count
-            ' rnd.Next(1 - n, n) returns -(n-1) to n-1, so the absolute value is always a valid
-            ' index from 0 to n-1. With n = 4 the raw value is -3 to 3. Index 0 comes from one raw
-            ' value, while every other index comes from two.
-            Dim idx As Integer = Math.Abs(rnd.Next(1 - pdata.Count, pdata.Count))
+            ' rnd.Next(0, n) returns a valid index from 0 to n-1, each index equally likely.
+            Dim idx As Integer = rnd.Next(0, pdata.Count)
             For Each q As clsExamQuest In pdata(idx).QuestList
                 ' ProjectIndex numbers the groups 1, 2, 3 in their shuffled order. Questions keep
                 ' their original order inside a group.
