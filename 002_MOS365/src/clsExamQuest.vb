@@ -150,10 +150,14 @@ Public Class clsExamQuest
     ''' <summary>練習時のファイルを作成する処理</summary>
     Public Function MakeTempFile(Optional ByVal isForce As Boolean = False, Optional makeFileName As String = Nothing) As Boolean
 
-        ' Copies the exam file into the question's temp folder under makeFileName. An existing
+        ' Copies the exam file into the question's temp folder under makeFileName, or under
+        ' FileName when makeFileName is omitted. An existing
         ' copy is kept unless isForce is set.
         Dim fName As String = Me.FileName
         If IsNothing(fName) = False Then
+            If IsNothing(makeFileName) Then
+                makeFileName = fName
+            End If
             Dim examFilePath As String = clsMosBase.GetExamFilePath(Me.ExamNo, fName)
             Dim fPath As String = IO.Path.Combine(clsMosBase.ExamTempFolderPath(Me.ExamNo, Me.QuestNo), makeFileName)
             If IO.File.Exists(examFilePath) Then
