@@ -125,7 +125,7 @@ Public Class clsExamTimer
         ResultSec = Math.Abs(ResultTime) Mod 3600
         ResultMin = Math.Abs(ResultSec) \ 60
         ResultSec = Math.Abs(ResultSec) Mod 60
-        If ResultSec >= 0 Or (ResultMin = 0 And ResultSec = 0) Then
+        If ResultTime >= 0 Then
             ResultTimeString = String.Format(" {0:00}:{1:00}:{2:00} ", ResultHour, ResultMin, ResultSec)
         Else
             '残り時間がマイナスに

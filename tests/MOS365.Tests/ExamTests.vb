@@ -145,6 +145,9 @@ Public Class ExamTests
         review.UseTime = timer.UseTime
         Assert.False(review.IsTimeOver)
         Assert.Equal(" 00:50:00 ", review.GetTimeString())
+        ' 時間切れのあと続けると残り時間はマイナスで出る
+        timer.UseTime = New DateTime(3005 * 10000000L)
+        Assert.Equal("-00:00:05 ", timer.GetTimeString())
         ' _ExamEnd after the time-out: SetMark(IsNotAnswered), True for a project left after it
         Dim app As New clsWordWindow
         Dim q = Start(2, app)(0).ExamQuest
