@@ -62,9 +62,9 @@ Public MustInherit Class clsInstallCheck
             '64Bitになくなった時は32Bitも考慮する
             '---------------------------------------------------------
             Dim reg32 As Microsoft.Win32.RegistryKey
-            ' If any one of the three values is empty, all three are read again from the 32-bit
-            ' view. A 64-bit value already found is overwritten there, even with an empty one. The
-            ' 64-bit values are kept only when the 32-bit key itself is missing.
+            ' If any one of the three values is empty, the empty ones are read again from the 32-bit
+            ' view. A 64-bit value already found is kept. The 64-bit values are used alone when the
+            ' 32-bit key itself is missing.
             If String.IsNullOrEmpty(NG64InstallationpathProduct) OrElse String.IsNullOrEmpty(ProductReleaseIds) OrElse String.IsNullOrEmpty(OK64Installationpath) Then
                 reg32 = RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry32)
                 ''------------------------------------------------------
@@ -72,10 +72,10 @@ Public MustInherit Class clsInstallCheck
                 ''------------------------------------------------------
                 reg32 = reg32.OpenSubKey("SOFTWARE\WOW6432Node\Microsoft\Office\ClickToRun\Configuration")
                 If reg32 IsNot Nothing Then
-                    OK64Installationpath = reg32.GetValue("InstallationPath", "").ToString()
+                    If String.IsNullOrEmpty(OK64Installationpath) Then OK64Installationpath = reg32.GetValue("InstallationPath", "").ToString()
                     'ClientVersionToReport
-                    NG64InstallationpathProduct = reg32.GetValue("ClientVersionToReport", "").ToString()
-                    ProductReleaseIds = reg32.GetValue("ProductReleaseIds", "").ToString()
+                    If String.IsNullOrEmpty(NG64InstallationpathProduct) Then NG64InstallationpathProduct = reg32.GetValue("ClientVersionToReport", "").ToString()
+                    If String.IsNullOrEmpty(ProductReleaseIds) Then ProductReleaseIds = reg32.GetValue("ProductReleaseIds", "").ToString()
                     reg32.Close()
 
                 End If
