@@ -535,9 +535,9 @@ Public MustInherit Class clsOfficeQuest
 
             number = _RemoveStatus(sourceFileName)
 
-            ' The tmp folder is removed only when it holds no files directly. A failure is
+            ' The tmp folder is removed only when it holds no files or folders. A failure is
             ' ignored.
-            If Directory.Exists(_EscapeDirectoryName) AndAlso Directory.GetFiles(_EscapeDirectoryName).Length <= 0 Then
+            If Directory.Exists(_EscapeDirectoryName) AndAlso Directory.GetFileSystemEntries(_EscapeDirectoryName).Length <= 0 Then
                 Try
                     Directory.Delete(_EscapeDirectoryName, True)
                 Catch ex As Exception
@@ -688,7 +688,7 @@ Public MustInherit Class clsOfficeQuest
 
             number = _RemoveStatus(sourceDirectoryName)
 
-            If Directory.Exists(_EscapeDirectoryName) AndAlso Directory.GetFiles(_EscapeDirectoryName).Length <= 0 Then
+            If Directory.Exists(_EscapeDirectoryName) AndAlso Directory.GetFileSystemEntries(_EscapeDirectoryName).Length <= 0 Then
                 Try
                     Directory.Delete(_EscapeDirectoryName, True)
                 Catch ex As Exception
