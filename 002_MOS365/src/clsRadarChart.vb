@@ -64,7 +64,9 @@ Public Class clsRadarChart
 
         ' A new bitmap is created on every call, so the chart always matches the current canvas
         ' size.
+        Dim oldImage As Image = _Canvas.Image
         _Canvas.Image = New Bitmap(_Canvas.Width, _Canvas.Height)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         Dim g As Graphics = Graphics.FromImage(_Canvas.Image)
 
         ' グラフィックオブジェクトに対しての設定
