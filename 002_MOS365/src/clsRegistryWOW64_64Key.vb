@@ -33,7 +33,7 @@ Public Class clsRegistryWOW64_64Key
 
         ' RegCreateKeyEx:指定されたサブキーを作成。
         '   成功時は0が返る
-        Dim retCode As Integer = NativeMethods.RegCreateKeyEx(hKey, subKey, 0, String.Empty, 0, &H13F, regSec, Disposition, 0)
+        Dim retCode As Integer = NativeMethods.RegCreateKeyEx(hKey, subKey, 0, String.Empty, 0, &H13F, regSec, hNewKey, Disposition)
 
         If retCode = 0 Then
 
