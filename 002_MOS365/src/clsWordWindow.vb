@@ -243,7 +243,7 @@ Partial Public Class clsWordWindow
                  (value And &HFF) >> (8 * 0),
                  (value And &HFF00) >> (8 * 1),
                  (value And &HFF0000) >> (8 * 2),
-                 (value And &HFF000000) >> (8 * 3)
+                 (value >> (8 * 3)) And &HFF
             }
     End Function
     ''' <summary>マクロの記録中かどうか</summary>
