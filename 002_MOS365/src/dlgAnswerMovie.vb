@@ -41,7 +41,7 @@ Public Class dlgAnswerMovie
         'タイトル
         Me.Text = clsMos.AppConstName
 
-        ' Hidden at start and shown only when navigation does not return 200.
+        ' Hidden at start; shown when navigation does not return 200 or WebView2 cannot start or navigate.
         Me.LblMessage.Visible = False
 
         _MovieUrl = projectMovie
@@ -77,7 +77,11 @@ Public Class dlgAnswerMovie
             WebView21.CoreWebView2.Navigate(_MovieUrl)
 
         Catch ex As System.Exception
-
+            logger.Error("WebView2 initialization or navigation failed", ex)
+            Me.WebView21.Visible = False
+            Me.LblMessage.Left = (Me.Width - Me.LblMessage.Width) / 2
+            Me.LblMessage.Top = (Me.Height - Me.LblMessage.Height) / 2
+            Me.LblMessage.Visible = True
         End Try
 
     End Sub
@@ -108,7 +112,11 @@ Public Class dlgAnswerMovie
         Try
             Await WebView21.EnsureCoreWebView2Async(Nothing)
         Catch ex As System.Exception
-
+            logger.Error("WebView2 creation failed", ex)
+            Me.WebView21.Visible = False
+            Me.LblMessage.Left = (Me.Width - Me.LblMessage.Width) / 2
+            Me.LblMessage.Top = (Me.Height - Me.LblMessage.Height) / 2
+            Me.LblMessage.Visible = True
         End Try
     End Sub
 
