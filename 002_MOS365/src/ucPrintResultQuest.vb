@@ -132,7 +132,7 @@ Public Class ucPrintResultQuest
         lblQuestName.Location = New Point(10, lblQuestName.Location.Y)
 
         Dim bgColor As Color
-        bgColor = ColorTranslator.FromHtml("0x5F89CF")
+        bgColor = ColorTranslator.FromHtml("#5F89CF")
         Me.BackColor = bgColor
 
         ' The transparent label lets the stretched header image show behind the text.
