@@ -17,6 +17,8 @@ Public Class ucResultQuest
 #Region "メンバー変数"
     '問題の内容を保持する変数
     Private _ExamQuest As clsExamQuest
+    '縞の色を決めた表示位置
+    Private _ViewIndex As Integer
 #End Region
 #Region "メソッド"
     Public Sub New()
@@ -153,6 +155,7 @@ Public Class ucResultQuest
     End Sub
 
     Public Sub _SetBackColor(ByVal viewIndex As Integer)
+        Me._ViewIndex = viewIndex
         Dim col As Color
         ' Even view positions use the darker stripe and odd positions the lighter one.
         If viewIndex Mod 2 = 0 Then
@@ -301,7 +304,7 @@ Public Class ucResultQuest
     End Sub
 
     Private Sub MouseLeaveProc()
-        Me._SetBackColor(QuestIndex)
+        Me._SetBackColor(_ViewIndex)
     End Sub
 
     Private Sub MouseEnterEvent(ByVal sender As System.Object, ByVal e As System.EventArgs)
