@@ -357,6 +357,7 @@ Partial Public Class velrovikExam
             dlg.Button1.ImageAlign = ContentAlignment.MiddleCenter
             dlg.TopMost = True
             dlg.ShowDialog()
+            dlg.Dispose()
             _setForegroundOfficeWindow()
         End If
 
@@ -467,8 +468,9 @@ Partial Public Class velrovikExam
                     If Not Directory.Exists(targetFolderName) Then
                         Directory.Move(srcFolderName, targetFolderName)
 
+                    Else
+                        Directory.Delete(srcFolderName, True)
                     End If
-                    File.Delete(srcFolderName)
                 End If
 
             Next
