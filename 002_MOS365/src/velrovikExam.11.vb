@@ -180,13 +180,14 @@ Partial Public Class velrovikExam
         Dim buildingBlocksDotx As String = IO.Path.Combine(UserSettingFolder, "Building Blocks.dotx")
         ' Top-level files in the live Theme folder are deleted first, so files the session added
         ' do not survive the restore.
+        Dim themeMoved As Boolean = True
         If Directory.Exists(themeDir) Then
             Dim fileNames As String() = Directory.GetFiles(_ThemePath, "*", SearchOption.TopDirectoryOnly)
             For Each fileName In fileNames
                 clsCommon.DeleteFile(fileName, 0)
             Next
 
-            _moveFile(themeDir, _ThemePath)
+            themeMoved = _moveFile(themeDir, _ThemePath)
 
         End If
         If File.Exists(buildingBlocksDotx) Then
@@ -223,7 +224,10 @@ Partial Public Class velrovikExam
         End If
         ' Deleting the backup folder last keeps the File.Copy calls in _userSettingsEvacute from
         ' meeting leftover files on the next session, because File.Copy does not overwrite.
-        Directory.Delete(UserSettingFolder, True)
+        ' The folder is kept when the Theme files could not all be moved back.
+        If themeMoved Then
+            Directory.Delete(UserSettingFolder, True)
+        End If
     End Sub
 
     Private Function _moveFile(sourceFilePath As String, toFilePath As String) As Boolean
@@ -455,7 +459,7 @@ Partial Public Class velrovikExam
                     tx.Add(p)
 
                     ' Jumps i past the closing marker so its characters are not scanned again.
-                    i += endIdx + 4
+                    i += endIdx + 3
                 End If
             End If
         Next
