@@ -470,7 +470,11 @@ Partial Public Class velrovikExam
             ' This is the baseline write time for the save check. It stays Nothing when the answer
             ' file does not exist.
             Dim strAnsFile As String = Path.Combine(_StartMenu.StudyFolder.Path,
-                                                clsMosBase.ExamFileName(_NowQuest.FileName, _NowQuest.ExamNo, _NowQuest.Task))
+                                                If(velrovikExam.ReviewModes.Pertask = ReviewMode Or
+                                                   velrovikExam.ReviewModes.Mark = ReviewMode Or
+                                                   velrovikExam.ReviewModes.Miss = ReviewMode,
+                                                   clsMosBase.ExamFileName(_NowQuest.FileName, _NowQuest.ExamNo, _NowQuest.QuestNo),
+                                                   clsMosBase.ExamFileNameNew(_NowQuest.FileName, _NowQuest.ExamNo, _NowQuest.ProjectNo)))
             If File.Exists(strAnsFile) Then
                 _LastWriteTime = File.GetLastWriteTime(strAnsFile)
             End If
