@@ -121,6 +121,7 @@ Partial Public Class velrovikExam
         End If
 
         lblProjectTitle.Text = _ClsQuestCategory.Title
+        lblProjectTitle.Visible = True
         If Label2.Visible Then
             ' A title that already runs past Label2 is hidden rather than clipped. Otherwise its
             ' width is capped at the gap to Label2 and its height at 20 pixels scaled by Dpi.
@@ -209,7 +210,7 @@ Partial Public Class velrovikExam
 
                         Else
                             upt.Visible = True
-                            If selectClsQuestContainer.ExamQuest.QuestNo = i Then
+                            If selectClsQuestContainer.ExamQuest.Task = i Then
                                 upt.BackColor = System.Drawing.Color.White
                                 upt.ForeColor = System.Drawing.Color.FromArgb(47, 85, 151)
                                 upt.Saiten.ForeColor = System.Drawing.Color.FromArgb(47, 85, 151)
