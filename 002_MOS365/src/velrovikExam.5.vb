@@ -308,7 +308,7 @@ Partial Public Class velrovikExam
         ' 指定したフォルダの直下にあるすべてのファイルを取得する
         Dim di As New System.IO.DirectoryInfo(settingName)
 
-        For Each _files As System.IO.FileInfo In di.EnumerateFiles("*", System.IO.SearchOption.AllDirectories)  ' 検索オプション指定
+        For Each _files As System.IO.FileInfo In di.GetFiles("*", System.IO.SearchOption.AllDirectories)  ' 検索オプション指定
             System.IO.File.Copy(_files.FullName, _files.FullName & "_bk")
         Next
     End Sub
@@ -512,7 +512,8 @@ Partial Public Class velrovikExam
     Private Sub timExamCount_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timExamCount.Tick
 
         ' The timer is off while the handler runs, so a tick cannot re-enter during the modal
-        ' dialog. It is turned back on at the end, except on the exit path, which returns early.
+        ' dialog. It is turned back on at the end, except on the exit path, which returns early,
+        ' and once the maximum display time has been exceeded.
         timExamCount.Enabled = False
 
         Dim timeStr As String = ExamTime.GetTimeString()
@@ -650,7 +651,7 @@ Partial Public Class velrovikExam
                 ExamTime.Restart()
             End If
         End If
-        timExamCount.Enabled = True
+        timExamCount.Enabled = Not (_StartMenu.Exam.NoUseTimeCount = False AndAlso ExamTime.IsOverMaxViewTime = True)
     End Sub
 
 #End Region
@@ -684,9 +685,9 @@ Partial Public Class velrovikExam
         If IsNothing(_ClsQuestCategory) = False Then
 
             Dim strUserSelectFileOnDesktop As String = Path.Combine(_StartMenu.StudyFolder.Path, clsMosBase.ExamFileNameNew(_NowQuest.FileName, _NowQuest.ExamNo, _ClsQuestCategory.CategoryNo))
-            ' Per-task and miss review save per question, while mark review and normal exams save
-            ' per category file.
-            If ReviewMode = ReviewModes.Pertask Or ReviewMode = ReviewModes.Miss Then
+            ' Per-task, mark and miss review save per question, while normal exams save per
+            ' category file.
+            If ReviewMode = ReviewModes.Pertask Or ReviewMode = ReviewModes.Mark Or ReviewMode = ReviewModes.Miss Then
                 strUserSelectFileOnDesktop = Path.Combine(_StartMenu.StudyFolder.Path, clsMosBase.ExamFileName(_NowQuest.FileName, _NowQuest.ExamNo, _NowQuest.QuestNo))
             End If
 
