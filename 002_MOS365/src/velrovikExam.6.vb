@@ -326,14 +326,15 @@ Partial Public Class velrovikExam
                     Me.Cursor = Cursors.Default
 
                 End If
+                Return
 
             Else
 
                 logger.Info("F02E05")
 
             End If
-            ' This point is reached after No and after any other dialog result, because only the
-            ' Yes branch returns early. The timer resumes after the Office window is back in
+            ' This point is reached only after a dialog result other than Yes or No, because both
+            ' of those branches return early. The timer resumes after the Office window is back in
             ' front.
             _OfcApp.Enabled = True
             Me._setForegroundOfficeWindow()
@@ -369,7 +370,8 @@ Partial Public Class velrovikExam
     End Sub
     Private Sub pbpReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbpReset.Click
         logger.Info("F02E08")
-        ' On any exception only the cursor is restored here.
+        ' On any exception the error is logged, the cursor and Office are restored and the timer
+        ' resumes.
         Try
             If _CanClose() Then
                 Dim msg As String
@@ -568,7 +570,10 @@ Partial Public Class velrovikExam
 
 
         Catch ex As Exception
+            logger.Error(ex.ToString())
             me.cursor=cursors.Default
+            _OfcApp.Enabled = True
+            ExamTime.Restart()
         End Try
 
     End Sub
