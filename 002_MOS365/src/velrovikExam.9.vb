@@ -72,13 +72,15 @@ Partial Public Class velrovikExam
 
                 For i = 0 To _QuestContainerList.Count - 1
                     Dim qc = _QuestContainerList(i)
-                    ' The whole list is stamped, not just the current project. Every container
-                    ' becomes not answered once time is over, and answered otherwise, overwriting
+                    ' Only containers of the current project are stamped. Each becomes not
+                    ' answered once time is over, and answered otherwise, overwriting
                     ' earlier values.
-                    If (Not ExamTime.IsTimeOver) Then
-                        qc.ExamQuest.IsNotAnswered = False
-                    Else
-                        qc.ExamQuest.IsNotAnswered = True
+                    If _NowQuest.ExamNo = qc.ExamQuest.ExamNo AndAlso _NowQuest.ProjectNo = qc.ExamQuest.ProjectNo Then
+                        If (Not ExamTime.IsTimeOver) Then
+                            qc.ExamQuest.IsNotAnswered = False
+                        Else
+                            qc.ExamQuest.IsNotAnswered = True
+                        End If
                     End If
                 Next
 
@@ -441,9 +443,9 @@ Partial Public Class velrovikExam
 
             _TileForms()
 
-            Me.Cursor = Cursors.Default
             ExamTime.Restart()
         End If
+        Me.Cursor = Cursors.Default
 
     End Sub
 
