@@ -650,7 +650,7 @@ Partial Class velrovikExam
         Me.Controls.Add(Me.lblProject)
         Me.Controls.Add(Me.lblTitle)
         Me.Controls.Add(Me.pnlQuest)
-        Me.Cursor = System.Windows.Forms.Cursors.No
+        Me.Cursor = System.Windows.Forms.Cursors.Default
         Me.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.MaximizeBox = False
