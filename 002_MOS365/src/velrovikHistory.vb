@@ -72,7 +72,12 @@ Public Class velrovikHistory
 
         _Data.ReadListXml()
 
+        Dim oldControls(Me.pnlResultList.Controls.Count - 1) As Control
+        Me.pnlResultList.Controls.CopyTo(oldControls, 0)
         Me.pnlResultList.Controls.Clear()
+        For Each oldControl In oldControls
+            oldControl.Dispose()
+        Next
 
         Dim dpi = clsCommon.GetDpi().x
         ' Fonts are divided by this factor and floored to cancel system scaling. At 144 dpi the
