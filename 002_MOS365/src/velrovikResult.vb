@@ -552,9 +552,10 @@ Public Class velrovikResult
                 ' The size is set before XGraphics is created from the page, so the drawing uses
                 ' the A4 dimensions.
                 page.Size = PageSize.A4
-                ' The image starts 7 points from the top and spans the full page width. Its height
-                ' is width × 1.587, so an A4 width of 595 points gives about 944 points.
-                XGraphics.FromPdfPage(page).DrawImage(pdfImage, 0, 7, page.Width, CInt(page.Width) * 1.587)
+                ' The image starts 7 points from the top and fills the rest of the page height. Its
+                ' width is height ÷ 1.587, so the proportions stay the same and it fits on the page.
+                Dim imageHeight As Double = page.Height.Point - 7
+                XGraphics.FromPdfPage(page).DrawImage(pdfImage, 0, 7, imageHeight / 1.587, imageHeight)
 
                 document.Save(saveDialog.FileName)
                 document.Dispose()
@@ -645,11 +646,11 @@ Public Class velrovikResult
                     CheckResult = "○"
                 End If
                 csvStandardItem = csvStandardItem & _
-                "," & eachQuest.Keyword.ToString
+                "," & QuoteCsvField(eachQuest.Keyword.ToString)
                 csvStandardItem = csvStandardItem & _
                 "," & CheckResult
                 csvStandardItem = csvStandardItem & _
-                "," & eachQuest.Title.ToString
+                "," & QuoteCsvField(eachQuest.Title.ToString)
             Next
 
             csvTitleItem = csvTitleItem + "名前" & "," & _
@@ -674,7 +675,7 @@ Public Class velrovikResult
                 _examTime = "--:--:--"
                 _reviewTime = "--:--:--"
             End If
-            csvExamItem = csvExamItem & inputUserName & ","
+            csvExamItem = csvExamItem & QuoteCsvField(inputUserName) & ","
             ' The rate is written unrounded, formatted with the current culture.
             csvExamItem = csvExamItem & rightPercent.ToString & "%,"
             csvExamItem = csvExamItem & TextNameForCSV & ","
@@ -691,10 +692,18 @@ Public Class velrovikResult
             csvExamItem = csvExamItem & useAnswer
             csvItem = csvExamItem & strRateForCSV & csvStandardItem
 
+            sw.WriteLine(csvTitleLine)
             sw.WriteLine(csvItem)
             sw.Close()
         End Using
     End Sub
+
+    Private Shared Function QuoteCsvField(ByVal value As String) As String
+        If value.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+            Return """" & value.Replace("""", """""") & """"
+        End If
+        Return value
+    End Function
 
     Private Sub pbpStartMenu_Click(sender As Object, e As EventArgs) Handles pbpStartMenu.Click
         logger.Info("F04E09")

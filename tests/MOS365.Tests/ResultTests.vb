@@ -94,15 +94,23 @@ Public Class ResultTests
     <Fact>
     Public Sub CsvLineOfFinishedExam()
         Dim csv = Path.GetTempFileName()
+        Dim commaCsv = Path.GetTempFileName()
         Using menu As New velrovikStartMenu, result As New velrovikResult
             menu.Exam = Finished(2, _Start)
             GetType(velrovikResult).GetField("_StartMenu", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(result, menu)
             GetType(velrovikResult).GetMethod("setExamResultCsv", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(result, {"山田", csv, "Select"})
+            GetType(velrovikResult).GetMethod("setExamResultCsv", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(result, {"山田,太郎", commaCsv, "Select"})
         End Using
         Dim lines = File.ReadAllLines(csv)
         File.Delete(csv)
-        Assert.Single(lines)
-        Dim f = lines(0).Split(","c)
+        ' 1 行目は列名で、2 行目のデータと列が並ぶ
+        Assert.Equal(2, lines.Length)
+        Assert.StartsWith("名前,正答率（総合）,試験科目,", lines(0))
+        Assert.Equal(lines(0).Split(","c).Length, lines(1).Split(","c).Length)
+        ' コンマを含む名前は引用符で囲まれ、後ろの列がずれない
+        Assert.StartsWith("""山田,太郎"",94%,Word 365,", File.ReadAllLines(commaCsv)(1))
+        File.Delete(commaCsv)
+        Dim f = lines(1).Split(","c)
         Assert.Equal("山田,94%,Word 365,一般(アソシエイト),第2回模擬試験,2024/05/06,01:02:03,00:00:00,オフ,オフ,オフ," &
                      "83%,83%,100%,100%,100%,100%", String.Join(",", f.Take(17)))
         Assert.Equal(17 + 35 * 3, f.Length)
