@@ -24,7 +24,7 @@ Public Class velrovikSizeConfig
         trbSize.Left = leftMargin + btnMinus.Width
         btnPlus.Left = leftMargin + btnMinus.Width + trbSize.Width
 
-        Dim x As Integer = 30
+        Dim x As Integer = owner.Left + 30
         ' With a manual start position, x is a screen coordinate and y puts the popup's bottom
         ' edge 30 px above the owner's bottom edge.
         Dim y As Integer = owner.Top + owner.Height - 30 - Me.Height
