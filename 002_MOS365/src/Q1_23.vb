@@ -21,8 +21,8 @@ Public Class Q1_23
                     SendEsc()
                     Threading.Thread.Sleep(500)
                     escCount += 1
-                    If escCount = 3 Then Exit Do
                     _App.Enabled = False
+                    If escCount = 3 Then Exit Do
                 Loop
                 _Word.App.ScreenUpdating = False
                 ' Toggled off then on with screen updating off, so markup ends up shown.

@@ -21,6 +21,7 @@ Public Class Q1_33
                     Threading.Thread.Sleep(500)
                     countComment += 1
                     If countComment = 3 Then
+                        _App.Enabled = False
                         Exit While
                     End If
                     _App.Enabled = False

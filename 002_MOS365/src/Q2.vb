@@ -137,6 +137,7 @@ Public Class Q2_01
                     System.Threading.Thread.Sleep(500)
                     loopCount += 1
                     If loopCount = 3 Then
+                        _App.Enabled = False
                         Exit Do
                     End If
                     _App.Enabled = False

@@ -18,9 +18,9 @@ Public Class Q2_24
           SendEsc()
           System.Threading.Thread.Sleep(500)
           cnt += 1
-          ' After the third attempt, the loop exits with _App left enabled.
-          If cnt = 3 Then Exit Do
+          ' After the third attempt, the loop exits with _App disabled.
           _App.Enabled = False
+          If cnt = 3 Then Exit Do
         Loop
 
         ' The markup display is toggled off and back on while screen updating is paused, and then

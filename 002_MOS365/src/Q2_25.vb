@@ -19,8 +19,8 @@ Public Class Q2_25
           SendEsc()
           System.Threading.Thread.Sleep(500)
           cnt += 1
-          If cnt = 3 Then Exit Do
           _App.Enabled = False
+          If cnt = 3 Then Exit Do
         Loop
 
         _Word.App.ScreenUpdating = False

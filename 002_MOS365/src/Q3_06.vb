@@ -27,6 +27,7 @@ Public Class Q3_06
                     System.Threading.Thread.Sleep(500)
                     ii += 1
                     If ii = 3 Then
+                        _App.Enabled = False
                         Exit Do
                     End If
 

@@ -22,9 +22,10 @@ Public Class Q3_09
 
           count += 1
 
-          ' At most three Esc presses are sent. On the third, the loop exits before _App is
-          ' disabled again, so _App stays enabled.
+          ' At most three Esc presses are sent. On the third, _App is disabled before the loop
+          ' exits.
           If count = 3 Then
+            _App.Enabled = False
             Exit While
           End If
           _App.Enabled = False

@@ -29,6 +29,7 @@ Public Class Q3_23
                     Threading.Thread.Sleep(500)
                     delcmt += 1
                     If delcmt = 3 Then
+                        _App.Enabled = False
                         Exit While
                     End If
                     _App.Enabled = False

@@ -17,6 +17,7 @@ Public Class Q3_29
                     System.Threading.Thread.Sleep(500)
                     tries += 1
                     If tries = 3 Then
+                        _App.Enabled = False
                         Exit Do
                     End If
                     _App.Enabled = False

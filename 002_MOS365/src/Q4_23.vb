@@ -21,8 +21,8 @@ Public Class Q4_23
                     SendEsc()
                     Threading.Thread.Sleep(500)
                     i += 1
-                    If i = 3 Then Exit Do
                     _App.Enabled = False
+                    If i = 3 Then Exit Do
                 Loop
 
                 ' The markup view is turned off and on with screen updates paused, and only then

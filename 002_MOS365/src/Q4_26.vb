@@ -22,8 +22,8 @@ Public Class Q4_26
                     Threading.Thread.Sleep(500)
                     i += 1
 
-                    If i = 3 Then Exit Do
                     _App.Enabled = False
+                    If i = 3 Then Exit Do
                 Loop
 
                 _Word.App.ScreenUpdating = False

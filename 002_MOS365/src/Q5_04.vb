@@ -27,6 +27,7 @@ Public Class Q5_04
                     System.Threading.Thread.Sleep(500)
                     cnt += 1
                     If cnt = 3 Then
+                        _App.Enabled = False
                         Exit Do
                     End If
                     _App.Enabled = False
