@@ -18,7 +18,7 @@ Public Class Q3_30
                     result.AddResult(tbl.Range.Text = "")
                     Dim titlePos As Integer
                     titlePos = doc.Range().Text.IndexOf("参加申込書（仮）")
-                    result.AddResult(tbl.Range.Start > titlePos)
+                    result.AddResult(titlePos >= 0 AndAlso tbl.Range.Start > titlePos)
                 Else
                     result.AddResult(False)
                 End If
