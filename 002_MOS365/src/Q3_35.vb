@@ -8,9 +8,13 @@ Public Class Q3_35
     Protected Overrides Function Mark() As Boolean
         Dim result As clsResult = New clsResult()
         logger.Info("QE01")
+        Dim oldMarkup As WdRevisionsMarkup
+        Dim oldView As WdRevisionsView
+        Dim filterSaved As Boolean = False
         Try
-            Dim oldMarkup As WdRevisionsMarkup = _Word.App.ActiveWindow.View.RevisionsFilter.Markup
-            Dim oldView As WdRevisionsView = _Word.App.ActiveWindow.View.RevisionsFilter.View
+            oldMarkup = _Word.App.ActiveWindow.View.RevisionsFilter.Markup
+            oldView = _Word.App.ActiveWindow.View.RevisionsFilter.View
+            filterSaved = True
             _Word.App.ScreenUpdating = False
             _Word.App.ActiveWindow.View.RevisionsFilter.Markup = WdRevisionsMarkup.wdRevisionsMarkupSimple
             _Word.App.ActiveWindow.View.RevisionsFilter.View = WdRevisionsView.wdRevisionsViewFinal
@@ -42,12 +46,19 @@ Public Class Q3_35
                 result.AddResult(False)
             End If
             result.AddResult(Not doc.TrackRevisions)
-            _Word.App.ActiveWindow.View.RevisionsFilter.Markup = oldMarkup
-            _Word.App.ActiveWindow.View.RevisionsFilter.View = oldView
         Catch ex As Exception
             logger.Warn("QE03")
             result.AddResult(False)
         Finally
+            If filterSaved Then
+                Try
+                    _Word.App.ActiveWindow.View.RevisionsFilter.Markup = oldMarkup
+                    _Word.App.ActiveWindow.View.RevisionsFilter.View = oldView
+                Catch ex As Exception
+                    logger.Warn("QE03")
+                    result.AddResult(False)
+                End Try
+            End If
             Try
                 _Word.App.ScreenUpdating = True
             Catch ex2 As Exception

@@ -22,10 +22,14 @@ Public Class Q4_17
         Dim rc As New clsResult
         logger.Info("QE01")
 
+        Dim firstMark As WdRevisionsMarkup
+        Dim firstView As WdRevisionsView
+        Dim filterSaved As Boolean = False
         Try
             ' Keeps the learner's markup and view settings so they can be put back after reading.
-            Dim firstMark As WdRevisionsMarkup = _Word.App.ActiveWindow.View.RevisionsFilter.Markup
-            Dim firstView As WdRevisionsView = _Word.App.ActiveWindow.View.RevisionsFilter.View
+            firstMark = _Word.App.ActiveWindow.View.RevisionsFilter.Markup
+            firstView = _Word.App.ActiveWindow.View.RevisionsFilter.View
+            filterSaved = True
 
             _Word.App.ScreenUpdating = False
             ' Reads under simple markup and final view. The expected sentence below contains the
@@ -74,15 +78,20 @@ Public Class Q4_17
                 rc.AddResult(doc.TrackRevisions = False)
             End If
 
-            ' The settings are restored only on the normal path. After an exception, Finally
-            ' resets only screen updating.
-            _Word.App.ActiveWindow.View.RevisionsFilter.Markup = firstMark
-            _Word.App.ActiveWindow.View.RevisionsFilter.View = firstView
-
         Catch ex As Exception
             logger.Warn("QE03")
             rc.AddResult(False)
         Finally
+            ' The settings are restored also after an exception, once they were read.
+            If filterSaved Then
+                Try
+                    _Word.App.ActiveWindow.View.RevisionsFilter.Markup = firstMark
+                    _Word.App.ActiveWindow.View.RevisionsFilter.View = firstView
+                Catch ex As Exception
+                    logger.Warn("QE03")
+                    rc.AddResult(False)
+                End Try
+            End If
             ' Errors while re-enabling screen updating are swallowed, so they cannot change the
             ' result.
             Try
