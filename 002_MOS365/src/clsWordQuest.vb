@@ -387,7 +387,7 @@ Public MustInherit Class clsWordQuest
         ' below to succeed.
         If velrovikExam.ReviewMode = velrovikExam.ReviewModes.None OrElse velrovikExam.ReviewMode = velrovikExam.ReviewModes.Project Then
             examFilePath = System.IO.Path.Combine(StudyCurrentFolderPath,
-                clsMosBase.ExamFileNameNew(_ExamQuest.FileName, _ExamQuest.ExamNo, _ExamQuest.QuestNo))
+                clsMosBase.ExamFileNameNew(_ExamQuest.FileName, _ExamQuest.ExamNo, _ExamQuest.ProjectNo))
         Else
             examFilePath = System.IO.Path.Combine(StudyCurrentFolderPath,
                 clsMosBase.ExamFileName(_ExamQuest.FileName, _ExamQuest.ExamNo, _ExamQuest.QuestNo))
