@@ -634,6 +634,7 @@ Public MustInherit Class clsOfficeQuest
                 Else
                     clsCommon.CopyFile(sourceFileName, destFileName)
                 End If
+                If Not File.Exists(destFileName) Then Throw New IOException(destFileName)
             End If
         End Sub
 
