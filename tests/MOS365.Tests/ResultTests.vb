@@ -5,7 +5,7 @@ Imports PdfSharp.Drawing
 Imports PdfSharp.Pdf
 
 ''' <summary>
-''' Result and history screens (issue 6): rate and standards, charts, CSV, PDF, history list / delete / open.
+''' Result and history screens: rate and standards, charts, CSV, PDF, history list / delete / open.
 ''' The forms' Load and the print handler call GetDpi (user32) or show dialogs, so the tests take the classes
 ''' those handlers join. Each test starts without examhistory.xml and puts back what was there.
 ''' </summary>
