@@ -17,11 +17,18 @@ Public Class dlgAnswerMovie
             Return
         Else
             logger.Info("D02E03 : code = " & e.HttpStatusCode)
-            Me.WebView21.Visible = False
-            Me.LblMessage.Left = (Me.Width - Me.LblMessage.Width) / 2
-            Me.LblMessage.Top = (Me.Height - Me.LblMessage.Height) / 2
-            Me.LblMessage.Visible = True
+            ShowFailureMessage()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Hides the player and shows the centred failure message.
+    ''' </summary>
+    Private Sub ShowFailureMessage()
+        Me.WebView21.Visible = False
+        Me.LblMessage.Left = (Me.Width - Me.LblMessage.Width) / 2
+        Me.LblMessage.Top = (Me.Height - Me.LblMessage.Height) / 2
+        Me.LblMessage.Visible = True
     End Sub
 
     '**************************************************
@@ -78,10 +85,7 @@ Public Class dlgAnswerMovie
 
         Catch ex As System.Exception
             logger.Error("WebView2 initialization or navigation failed", ex)
-            Me.WebView21.Visible = False
-            Me.LblMessage.Left = (Me.Width - Me.LblMessage.Width) / 2
-            Me.LblMessage.Top = (Me.Height - Me.LblMessage.Height) / 2
-            Me.LblMessage.Visible = True
+            ShowFailureMessage()
         End Try
 
     End Sub
@@ -113,10 +117,7 @@ Public Class dlgAnswerMovie
             Await WebView21.EnsureCoreWebView2Async(Nothing)
         Catch ex As System.Exception
             logger.Error("WebView2 creation failed", ex)
-            Me.WebView21.Visible = False
-            Me.LblMessage.Left = (Me.Width - Me.LblMessage.Width) / 2
-            Me.LblMessage.Top = (Me.Height - Me.LblMessage.Height) / 2
-            Me.LblMessage.Visible = True
+            ShowFailureMessage()
         End Try
     End Sub
 
