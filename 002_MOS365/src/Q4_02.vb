@@ -23,7 +23,7 @@ Public Class Q4_02
             Dim nodes As XmlNodeList = xmlDoc.SelectNodes("//w:body/w:p/w:r", nsManager)
 
             For Each n As XmlNode In nodes
-                Dim s As String = n.LastChild.ChildNodes(0).InnerText
+                Dim s As String = n.LastChild.InnerText
                 If s <> "" Then
                     If Not IsNothing(n("w:rPr")) Then
                         If (Not IsNothing(n("w:rPr")("w:iCs")) AndAlso Not IsNothing(n("w:rPr")("w:i"))) Then
