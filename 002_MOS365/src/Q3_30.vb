@@ -15,7 +15,7 @@ Public Class Q3_30
                 result.AddResult(tbl.Columns.Count = 2)
                 result.AddResult(tbl.Rows.Count = 5)
                 If result.IsRight Then
-                    result.AddResult(tbl.Range.Text = "")
+                    result.AddResult(tbl.Range.Text.Replace(vbCr & Chr(7), "") = "")
                     Dim titlePos As Integer
                     titlePos = doc.Range().Text.IndexOf("参加申込書（仮）")
                     result.AddResult(titlePos >= 0 AndAlso tbl.Range.Start > titlePos)
