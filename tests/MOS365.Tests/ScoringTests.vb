@@ -45,6 +45,37 @@ Public Class ScoringTests
     End Sub
 
     <Fact>
+    Public Sub Q3_30_EmptyTableTwoLinesBelowTheTitle()
+        ' Word ends each cell of a table's text with vbCr & Chr(7), and each row with one more
+        Dim form = Sub(d As Word.Document, cell As String)
+                       d.Paragraphs.Add().Range.Text = "参加申込書（仮）" & vbCr
+                       d.Paragraphs.Add().Range.Text = vbCr
+                       d.Paragraphs.Add().Range.Text = "参加者氏名" & vbCr
+                       d.Tables.Add(d.Range(0, 0), 1, 1)
+                       d.Tables.Add(d.Range(10, 10), 5, 2).Range.Text = String.Concat(Enumerable.Repeat(cell & cell & vbCr & Chr(7), 5))
+                   End Sub
+        ' CompStr's Wide conversion needs the learner's Japanese culture
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
+        Try
+            Assert.Equal(clsResult.ResultTypes.Right, Score(3, 30, Sub(d) form(d, vbCr & Chr(7))))
+            Assert.Equal(clsResult.ResultTypes.Miss, Score(3, 30, Sub(d) form(d, "氏名" & vbCr & Chr(7))))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Q4_02_RunColors_WithATabRun()
+        Dim body = Sub(d As Word.Document, rPr As String)
+                       d.WordOpenXML = "<w:document xmlns:w=""http://schemas.openxmlformats.org/wordprocessingml/2006/main""><w:body><w:p>" &
+                           "<w:r><w:rPr>" & rPr & "</w:rPr><w:t>本文</w:t></w:r><w:r><w:tab/></w:r></w:p></w:body></w:document>"
+                   End Sub
+        Assert.Equal(clsResult.ResultTypes.Right, Score(4, 2, Sub(d) body(d, "<w:b/>")))
+        Assert.Equal(clsResult.ResultTypes.Miss, Score(4, 2, Sub(d) body(d, "<w:color w:val=""FF0000""/>")))
+    End Sub
+
+    <Fact>
     Public Sub Q4_21_TableCellSpacing()
         Assert.Equal(clsResult.ResultTypes.Right, Score(4, 21, Sub(d) d.Tables.Add(d.Range(), 4, 2).Spacing = 2.8F))
         Assert.Equal(clsResult.ResultTypes.Miss, Score(4, 21, Sub(d) d.Tables.Add(d.Range(), 4, 2)))
