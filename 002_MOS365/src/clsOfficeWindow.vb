@@ -466,7 +466,7 @@ Public MustInherit Class clsOfficeWindow
                         handleList.Add(tHwnd)
                     Else
                         NativeMethods.GetWindowText(tHwnd, title, Len(title))
-                        If title.IndexOf(innerTitle) >= 0 Then handleList.Add(tHwnd)
+                        If title.Split(ControlChars.NullChar)(0).IndexOf(innerTitle) >= 0 Then handleList.Add(tHwnd)
                     End If
                 End If
             Else
@@ -602,7 +602,7 @@ Public MustInherit Class clsOfficeWindow
                         NativeMethods.PostMessage(tHwnd, NativeMethods.PostMessages.WM_CLOSE, 0, 0)
                     Else
                         NativeMethods.GetWindowText(tHwnd, title, Len(title))
-                        If title.IndexOf(innerTitle) >= 0 Then NativeMethods.PostMessage(tHwnd, NativeMethods.PostMessages.WM_CLOSE, 0, 0)
+                        If title.Split(ControlChars.NullChar)(0).IndexOf(innerTitle) >= 0 Then NativeMethods.PostMessage(tHwnd, NativeMethods.PostMessages.WM_CLOSE, 0, 0)
                     End If
                 Else
                     Exit Do
