@@ -442,6 +442,8 @@ Public Class NativeMethods
 
     '文字及びデータを格納する場合用
     Friend Declare Function RegSetValueEx Lib "advapi32" Alias "RegSetValueExA" (ByVal hKey As IntPtr, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByRef szData As String, ByVal cbData As Integer) As Integer
+    '数値を格納する場合用
+    Friend Declare Function RegSetValueEx Lib "advapi32" Alias "RegSetValueExA" (ByVal hKey As IntPtr, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByRef lpData As Integer, ByVal cbData As Integer) As Integer
 
 
     'レジストリキーオープン

@@ -43,7 +43,7 @@ Public Class clsRegistryWOW64_64Key
                     ' Implicit conversion: a value that cannot become an Integer throws here, and
                     ' nothing in this method catches it.
                     lngValue = varValue
-                    retCode = NativeMethods.RegSetValueEx(hNewKey, valName, 0, NativeMethods.RegTypeConstants.REG_DWORD, CStr(lngValue), Len(lngValue))
+                    retCode = NativeMethods.RegSetValueEx(hNewKey, valName, 0, NativeMethods.RegTypeConstants.REG_DWORD, lngValue, Len(lngValue))
                     retVal = (retCode = 0)      '成否
 
                 Case NativeMethods.RegTypeConstants.REG_SZ
